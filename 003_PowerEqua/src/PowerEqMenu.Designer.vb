@@ -21,6 +21,7 @@ Partial Class PowerEqMenu
         Me.MenuCalc = New System.Windows.Forms.MenuItem
         Me.MenuCal = New System.Windows.Forms.MenuItem
         Me.MenuCalDisp = New System.Windows.Forms.MenuItem
+        Me.MenuCalPrint = New System.Windows.Forms.MenuItem
         Me.menuEnd = New System.Windows.Forms.MenuItem
         Me.Label1 = New System.Windows.Forms.Label
         Me.Label2 = New System.Windows.Forms.Label
@@ -103,7 +104,7 @@ Partial Class PowerEqMenu
         'MenuCalc
         '
         Me.MenuCalc.Index = 1
-        Me.MenuCalc.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuCal, Me.MenuCalDisp})
+        Me.MenuCalc.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuCal, Me.MenuCalDisp, Me.MenuCalPrint})
         Me.MenuCalc.Text = "計算　　　　　　"
         '
         'MenuCal
@@ -115,6 +116,11 @@ Partial Class PowerEqMenu
         '
         Me.MenuCalDisp.Index = 1
         Me.MenuCalDisp.Text = "計算結果の再表示"
+        '
+        'MenuCalPrint
+        '
+        Me.MenuCalPrint.Index = 2
+        Me.MenuCalPrint.Text = "計算結果の印刷"
         '
         'menuEnd
         '
@@ -211,6 +217,7 @@ Partial Class PowerEqMenu
     Friend WithEvents MenuItem3 As System.Windows.Forms.MenuItem
     Friend WithEvents MenuCal As System.Windows.Forms.MenuItem
     Friend WithEvents MenuCalDisp As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuCalPrint As System.Windows.Forms.MenuItem
     Friend WithEvents Label4 As System.Windows.Forms.Label
 #End Region
 End Class

@@ -206,4 +206,23 @@ Public Class PowerEqMenu
         MsgBox("計算結果の再表示" + vbCrLf + CalcRes, vbOKOnly, "計算確認")
     End Sub
 
+    Private Sub MenuCalPrint_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuCalPrint.Click
+        Dim PDoc As New System.Drawing.Printing.PrintDocument
+        ArrText.Clear()
+        Try
+            Dim fx As New System.IO.StreamReader(Fy)
+            Do While fx.Peek() <> -1
+                ArrText.Add(fx.ReadLine())
+            Loop
+            fx.Close()
+        Catch
+            MsgBox("計算結果ファイルが開けません！", MsgBoxStyle.OkOnly, "オープンエラー")
+            Exit Sub
+        End Try
+        Nline = ArrText.Count
+        Kindex = 0
+        AddHandler PDoc.PrintPage, AddressOf PDoc_PrintPage
+        PDoc.Print()
+    End Sub
+
 End Class

@@ -1,0 +1,94 @@
+Imports System.IO
+''' <summary>
+''' Runs the root search on load, writes the report and shows a summary.
+''' </summary>
+Public Class PowerEqCal3
+
+    Private Sub ResFile(ByVal sw As StreamWriter)
+        sw.WriteLine("＜＜１元高次方程式計算の結果＞＞")
+        sw.WriteLine(PowerEqCom.Title)
+        sw.WriteLine("［入力データファイル］," & PowerEqCom.Fm)
+        sw.WriteLine("X範囲の下限値," & Str(PowerEqCom.XL))
+        sw.WriteLine("X範囲の上限値," & Str(PowerEqCom.XU))
+        sw.WriteLine("X探索の増分," & Str(PowerEqCom.DeltaX))
+        sw.WriteLine("X解の許容誤差," & Str(PowerEqCom.EpsX))
+        sw.WriteLine("------------------------------------------------------------")
+        PowerEqCom.CalcRes = "＜方程式の解＞" & vbCrLf & "解番号、   解、   f(解)"
+        sw.WriteLine(PowerEqCom.CalcRes)
+    End Sub
+
+    Private Sub ResFile1(ByVal I As Integer, ByVal Xroot As Single, ByVal sw As StreamWriter)
+        Dim Str1 As String
+
+        Str1 = Str$(I) & ",   " & Str$(Xroot) & ",   " & Str$(PowerEqCom.EquaValue(Xroot))
+        sw.WriteLine(Str1)
+        ' Only the first ten roots go into the message box text; the file gets all of them.
+        If (I < 11) Then
+            PowerEqCom.CalcRes = PowerEqCom.CalcRes & vbCrLf & Str1
+        ElseIf (I = 11) Then
+            PowerEqCom.CalcRes = PowerEqCom.CalcRes & vbCrLf & "以下省略"
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Steps x from XL to XU by DeltaX; a step whose ends differ in sign is narrowed by regula
+    ''' falsi, and a step starting exactly on a root gives that point.
+    ''' </summary>
+    Private Sub PowerEqCal3_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        Dim X, Xn, Xroot, Fl, Fr As Single
+        Dim Kh, Nroot As Integer
+        Dim As_name As String
+        Dim ST As String
+        Dim Sw As StreamWriter
+
+        Me.Show()
+        ST = ""
+        PowerEqCom.TimCal(0, ST)
+        Label1.Text = "計算実施中！"
+        Label2.Text = "しばらくお待ちください。"
+        Label3.Text = ""
+        Me.Refresh()
+
+        Sw = New StreamWriter(PowerEqCom.Fy)
+        ResFile(Sw)
+        Nroot = 0
+        X = PowerEqCom.XL
+        Do While X < PowerEqCom.XU
+            Xn = X + PowerEqCom.DeltaX
+            If Xn > PowerEqCom.XU Then Xn = PowerEqCom.XU
+            Fl = PowerEqCom.EquaValue(X)
+            Fr = PowerEqCom.EquaValue(Xn)
+            If Fl = 0 Then
+                Nroot = Nroot + 1
+                ResFile1(Nroot, X, Sw)
+            ElseIf Fl * Fr < 0 Then
+                PowerEqCom.ReguFalsCal(Kh, PowerEqCom.EpsX, Xroot, X, Xn)
+                If Kh = 0 Then
+                    Nroot = Nroot + 1
+                    ResFile1(Nroot, Xroot, Sw)
+                Else
+                    Sw.WriteLine("X＝" & Str$(X) & " ～" & Str$(Xn) & "  収束しません")
+                End If
+            End If
+            X = Xn
+        Loop
+        If Nroot = 0 Then
+            As_name = "X範囲内に解は見つかりませんでした。"
+            Sw.WriteLine(As_name)
+            PowerEqCom.CalcRes = PowerEqCom.CalcRes & vbCrLf & As_name
+        End If
+        Sw.WriteLine("------------------------------------------------------------")
+        PowerEqCom.TimCal(1, ST)
+        As_name = "END   " & ST
+        Sw.WriteLine(As_name)
+        Sw.Close()
+        Label1.Text = "計算終了！"
+        Label2.Text = "計算結果をファイルへ出力しました。"
+        Label3.Text = As_name
+        As_name = "計算が終了しました。" & vbCrLf & PowerEqCom.CalcRes
+        Me.BringToFront()
+        MsgBox(As_name, , "計算確認")
+        Me.Close()
+
+    End Sub
+End Class
