@@ -1,0 +1,147 @@
+Imports System.Reflection
+
+''' <summary>
+''' The jobs every program's menu shares (JOBS.md 1, 2, 4, 5, 6, 8, 9 and 10), run from that menu
+''' on a data file of that program. The sample is the data file after its "プログラム名," with |
+''' for line ends, and its title line is T.
+''' </summary>
+<TestFixture(GetType(LineEqua.LineEqMenu), GetType(LineEqua.LineEquaCom), "LineEquaFileA", "LineEqua|T|n,2|h|h|1,2,1,5|2,1,3,10")>
+<TestFixture(GetType(BMSolverH.BMSolHMenu), GetType(BMSolverH.SolvHCom), "BMSolHfileA", "BMSolverH|T|n,2|m,2|h|h|1,2,-1,1|2,2,0,1")>
+<TestFixture(GetType(PowerEqua.PowerEqMenu), GetType(PowerEqua.PowerEqCom), "PowerEquaFileA", "PowerEqua|T|n,2|h|h|a0,-2|a1,0|a2,1")>
+<TestFixture(GetType(OrdDiffEqua.OrdDiffMenu), GetType(OrdDiffEqua.OrdDiffCom), "OrdDiffFileA", "OrdDiffEqua|T|n,0|h|h|a0,0|b0,0|b1,1|b2,0")>
+<TestFixture(GetType(BMSolverF.BMSolFMenu), GetType(BMSolverF.SolvFCom), "BMSolFfileA", "BMSolverF|T|n,2|m,2|h|h|1,0,2,1,3|2,1,2,0,3")>
+Public Class MenuJobs
+    Private ReadOnly MenuType, Com As Type
+    Private ReadOnly FileA, Sample As String
+    Private Menu As Form
+    Private Dir As String
+
+    Sub New(menuType As Type, com As Type, fileA As String, sample As String)
+        Me.MenuType = menuType : Me.Com = com : Me.FileA = fileA
+        Me.Sample = "プログラム名," & sample.Replace("|", vbCrLf) & vbCrLf
+    End Sub
+
+    ''' <summary>A global of the program's module.</summary>
+    Private Property G(name As String) As Object
+        Get
+            Return Com.GetField(name).GetValue(Nothing)
+        End Get
+        Set(value As Object)
+            Com.GetField(name).SetValue(Nothing, value)
+        End Set
+    End Property
+
+    Private Function Item(name As String, Optional form As Form = Nothing) As MenuItem
+        Return CType(Field(If(form, Menu), name), MenuItem)
+    End Function
+
+    Private Function DataFile(name As String, title As String) As String
+        Dim f = Path.Combine(Dir, name)
+        File.WriteAllText(f, Sample.Replace(vbLf & "T" & vbCr, vbLf & title & vbCr))
+        Return f
+    End Function
+
+    <SetUp> Sub Start()
+        Menu = CType(Activator.CreateInstance(MenuType), Form)
+        Menu.Show()
+        Dir = NewDir()
+        G("DirOpen") = Dir
+        G("KdataChange") = 0
+        G("Fm") = ""
+        Array.Clear(CType(G("UFileA"), String()), 0, 7)
+    End Sub
+
+    <TearDown> Sub Finish()
+        UI.Reset()
+        Directory.Delete(Dir, True)
+    End Sub
+
+    <Test> Sub Job1_StartRestoresBackupOptionAndRecentFiles()
+        Dim home = Application.StartupPath
+        Dim opt = Path.Combine(home, MenuType.Name & ".tmp"), recent = Path.Combine(home, FileA & ".tmp")
+        File.WriteAllText(opt, "0" & vbCrLf)
+        File.WriteAllText(recent, "/a/one.dat" & vbCrLf & "/a/two.dat" & vbCrLf)
+        Try
+            Dim m = CType(Activator.CreateInstance(MenuType), Form)
+            m.Show()
+            Assert.That(G("DirOpen"), [Is].EqualTo(home))
+            Assert.That(Item("MenuItem3", m).Checked, [Is].False)
+            Assert.That(Item("UseFileA2", m).Text, [Is].EqualTo("2: /a/two.dat"))
+            Assert.That(Item("UseFileA3", m).Enabled, [Is].False)
+        Finally
+            File.Delete(opt) : File.Delete(recent)
+        End Try
+    End Sub
+
+    <Test> Sub Job2_LoadReadsBacksUpAndListsTheFile_RefusesAnotherProgramsFile()
+        Dim f = DataFile("d.dat", "Loaded")
+        Run(Sub() Item("MenuFile0").PerformClick(), f)
+        Assert.That(G("Title"), [Is].EqualTo("Loaded"))
+        Assert.That(File.Exists(Path.Combine(Dir, "d.bak")))
+        Assert.That(CType(G("UFileA"), String())(1), [Is].EqualTo(f))
+
+        Dim other = Path.Combine(Dir, "o.dat")
+        File.WriteAllText(other, "プログラム名," & If(Sample.Contains("LineEqua"), "PowerEqua", "LineEqua") & vbCrLf & "Other" & vbCrLf)
+        Run(Sub() Item("MenuFile0").PerformClick(), other)
+        Assert.That(Seen, Has.Member("データエラー|データファイルが違います！"))
+        Assert.That(G("Title"), [Is].EqualTo("Loaded"))
+    End Sub
+
+    <Test> Sub Job4_SaveWritesTheDataFile()
+        Dim source = DataFile("in.dat", "Saved")
+        Com.GetMethod("DfileInputU").Invoke(Nothing, {source})
+        G("KdataChange") = 1
+        Dim f = Path.Combine(Dir, "s.dat")
+        Run(Sub() Item("MenuFile2").PerformClick(), f)
+        Assert.That(File.ReadAllLines(f).Take(2), [Is].EqualTo(File.ReadAllLines(source).Take(2)))
+        Assert.That(Seen.Last(), [Is].EqualTo("ファイル保存完了|データをファイルへ保存しました。"))
+        Assert.That(G("KdataChange"), [Is].EqualTo(0))
+    End Sub
+
+    <Test> Sub Job5_BackupOptionTogglesIsWrittenAndDecidesTheBackup()
+        Item("MenuItem3").PerformClick()
+        Assert.That(Item("MenuItem3").Checked, [Is].False)
+        Assert.That(File.ReadAllText(Path.Combine(Dir, MenuType.Name & ".tmp")).Trim(), [Is].EqualTo("0"))
+        Run(Sub() Item("MenuFile0").PerformClick(), DataFile("d.dat", "T"))
+        Assert.That(File.Exists(Path.Combine(Dir, "d.bak")), [Is].False)
+        Item("MenuItem3").PerformClick()
+        Assert.That(G("KdataBackup"), [Is].EqualTo(1))
+    End Sub
+
+    <Test> Sub Job6_RecentFileOpensAndMovesToTheTop()
+        Dim a = DataFile("a.dat", "A"), b = DataFile("b.dat", "B")
+        Run(Sub() Item("MenuFile0").PerformClick(), b)
+        Run(Sub() Item("MenuFile0").PerformClick(), a)
+        GetType(MenuItem).GetMethod("OnPopup", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Item("UseFileA"), {EventArgs.Empty})
+        Assert.That(Item("UseFileA2").Text, [Is].EqualTo("2: " & b))
+        Run(Sub() Item("UseFileA2").PerformClick(), b)
+        Assert.That(G("Title"), [Is].EqualTo("B"))
+        Assert.That(CType(G("UFileA"), String()).Skip(1).Take(2), [Is].EqualTo({b, a}))
+    End Sub
+
+    <Test> Sub Job8_ResultShownAgain()
+        G("CalcRes") = "x = 1"
+        Run(Sub() Item("MenuCalDisp").PerformClick())
+        Assert.That(Seen.Last(), [Is].EqualTo("計算確認|計算結果の再表示" & vbCrLf & "x = 1"))
+    End Sub
+
+    <Test> Sub Job9_PrintSendsEveryReportLine_MissingReportIsReported()
+        Dim rep = Path.Combine(Dir, "r.rep")
+        File.WriteAllLines(rep, Enumerable.Range(1, 150).Select(Function(i) "line" & i))
+        G("Fy") = rep
+        Run(Sub() Item("MenuCalPrint").PerformClick())
+        Assert.That(G("Nline"), [Is].EqualTo(150))
+        Assert.That(G("Kindex"), [Is].EqualTo(150))
+
+        G("Fy") = Path.Combine(Dir, "none.rep")
+        Run(Sub() Item("MenuCalPrint").PerformClick())
+        Assert.That(Seen.Last(), [Is].EqualTo("オープンエラー|計算結果ファイルが開けません！"))
+    End Sub
+
+    <Test> Sub Job10_EndAsksFirstWhenDataChanged()
+        G("KdataChange") = 1
+        Run(Sub() Item("menuEnd").PerformClick(), "No")
+        Assert.That(Seen.Last(), Does.EndWith("ファイルが変更されていますが、保存なしでよいですか？"))
+        Assert.That(Menu.Visible)
+    End Sub
+End Class
