@@ -75,6 +75,19 @@ Module UI
         Throw New MissingMemberException(obj.GetType().Name, name)
     End Function
 
+    ''' <summary>Puts text in a grid cell and sends the grid a key press, as typing there does.</summary>
+    Sub Enter(grid As DataGridView, col As Integer, row As Integer, text As String)
+        grid(col, row).Value = text
+        GetType(Control).GetMethod("OnKeyDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(grid, {New KeyEventArgs(Keys.D0)})
+    End Sub
+
+    ''' <summary>The numbers in the report's lines after the heading, up to a dashed line.</summary>
+    Function Rows(report As String, heading As String) As Double()()
+        Return File.ReadAllLines(report).SkipWhile(Function(l) l <> heading).Skip(1).
+            TakeWhile(Function(l) Not l.StartsWith("---")).
+            Select(Function(l) l.Split(","c).Select(Function(x) Val(x)).ToArray()).ToArray()
+    End Function
+
     ''' <summary>The open form of type T (the one the program showed last).</summary>
     Function Open(Of T As Form)() As T
         Return Application.OpenForms.OfType(Of T)().Last()

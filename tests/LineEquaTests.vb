@@ -1,0 +1,95 @@
+Imports LineEqua
+
+''' <summary>LineEqua's own jobs (JOBS.md 3 and 7) from its menu, and the rules they rest on.</summary>
+Public Class LineEquaTests
+    Private Menu As LineEqMenu
+    Private Dir As String
+
+    <SetUp> Sub Start()
+        Menu = New LineEqMenu
+        Menu.Show()
+        Dir = NewDir()
+        DirOpen = Dir : Fm = "" : KdataChange = 0
+    End Sub
+
+    <TearDown> Sub Finish()
+        UI.Reset()
+        Directory.Delete(Dir, True)
+    End Sub
+
+    <Test> Sub Job3_EnteredDataIsSavedAndLoadsBack()
+        Menu.MenuFile1.PerformClick()
+        Dim d1 = Open(Of LineEqDat1)()
+        d1.TextBox1.Text = "three"
+        d1.TextBox2.Text = "3"
+        d1.Button1.PerformClick()
+        Dim grid = Open(Of LineEqDat2)().DataGrid1
+        Dim rows = {"0,2,5,-4", "1,1,1,6", "2,5,-1,27"}
+        For i = 0 To 2
+            For j = 0 To 3
+                Enter(grid, j + 1, i, rows(i).Split(","c)(j))
+            Next
+        Next
+        Assert.That(KdataChange, [Is].EqualTo(1))
+        Open(Of LineEqDat2)().Button1.PerformClick()
+        Dim f = Path.Combine(Dir, "three.dat")
+        Run(Sub() Open(Of LineEqDat1)().Button3.PerformClick(), "Yes", f)
+        Assert.That(KdataChange, [Is].EqualTo(0))
+
+        N = 0 : Tk = Nothing : Tf = Nothing
+        Run(Sub() Menu.MenuFile0.PerformClick(), f)
+        Assert.That(Title, [Is].EqualTo("three"))
+        Assert.That({Tk(1, 3), Tk(3, 2), Tf(3)}, [Is].EqualTo({5, 5, 27}))
+    End Sub
+
+    <Test> Sub Job7_CalcSolvesAndReports_SingularSystemAndBadFilesAreReported()
+        Dim f = Path.Combine(Dir, "eq.dat"), rep = Path.Combine(Dir, "eq.rep")
+        File.WriteAllText(f, "プログラム名,LineEqua" & vbLf & "t" & vbLf & "変数の数,3" & vbLf & "h" & vbLf & "h" & vbLf &
+                          "1,0,2,5,-4" & vbLf & "2,1,1,1,6" & vbLf & "3,2,5,-1,27" & vbLf)
+        Calc(f, rep)
+        Assert.That(Seen.Last(), Does.StartWith("計算確認|計算が終了しました。"))
+        Dim x = Rows(rep, "変数番号、   解")
+        Assert.That(x.Select(Function(r) r(1)), [Is].EqualTo({5, 3, -2}).Within(0.0001))
+
+        File.WriteAllText(f, File.ReadAllText(f).Replace("3,2,5,-1,27", "3,1,3,6,2"))
+        File.Delete(rep)
+        Calc(f, rep)
+        Assert.That(Seen.Last(), Does.StartWith("計算エラー|pivotvalue=0 AT k= 3"))
+        Assert.That(File.Exists(rep), [Is].False)
+
+        Calc(Path.Combine(Dir, "none.dat"), rep)
+        Assert.That(Seen.Last(), [Is].EqualTo("オープンエラー|入力データファイルが開けません！"))
+        File.WriteAllText(f, "プログラム名,LineEqua" & vbLf & "t" & vbLf & "変数の数,3" & vbLf)
+        Calc(f, rep)
+        Assert.That(Seen.Last(), [Is].EqualTo("ファイルエラー|入力データファイルを読み込めません！"))
+    End Sub
+
+    Private Sub Calc(data As String, report As String)
+        Menu.MenuCal.PerformClick()
+        Dim c = Open(Of LineEqCalc)()
+        c.TextBox1.Text = data
+        c.TextBox2.Text = report
+        Run(Sub() c.Button1.PerformClick())
+    End Sub
+
+    <Test> Sub GausCalc_SwapsRowsPastAZeroPivot_StopsOnAZeroColumn()
+        Dim a(,) As Double = {{0, 0, 0}, {0, 0, 1}, {0, 2, 1}}, b() As Double = {0, 3, 5}, kh As Integer
+        GausCalc(kh, 2, a, b)
+        Assert.That({kh, b(1), b(2)}, [Is].EqualTo({0, 1, 3}))
+
+        Dim s(,) As Double = {{0, 0, 0}, {0, 1, 2}, {0, 2, 4}}, c() As Double = {0, 1, 2}
+        Run(Sub() GausCalc(kh, 2, s, c))
+        Assert.That(kh, [Is].EqualTo(-1))
+        Assert.That(Seen.Last(), Does.StartWith("計算エラー|pivotvalue=0 AT k= 2"))
+    End Sub
+
+    <Test> Sub UFileAddA_MovesAKnownFileUpAndShiftsInANewOne()
+        UFileA = {"A", "C", "A", "B", "", "", ""}
+        UFileAddA()
+        Assert.That(UFileA.Skip(1).Take(3), [Is].EqualTo({"A", "C", "B"}))
+        UFileA(0) = "D"
+        UFileAddA()
+        Assert.That(UFileA.Skip(1).Take(4), [Is].EqualTo({"D", "A", "C", "B"}))
+        Assert.That(File.ReadAllLines(Path.Combine(Dir, "LineEquaFileA.tmp")), [Is].EqualTo({"D", "A", "C", "B"}))
+    End Sub
+End Class
