@@ -138,6 +138,26 @@ Public Class MenuJobs
         Assert.That(Seen.Last(), [Is].EqualTo("オープンエラー|計算結果ファイルが開けません！"))
     End Sub
 
+    <Test> Sub PrintPage_DrawsTheReportAPageAtATime()
+        Dim lines = CType(G("ArrText"), ArrayList)
+        lines.Clear()
+        lines.AddRange(Enumerable.Range(1, 25).Select(Function(i) "line" & i).ToArray())
+        G("Nline") = 25 : G("Kindex") = 0
+        Using bmp As New Bitmap(400, 400), gr = Graphics.FromImage(bmp)
+            ' Ten lines fit between the margins.
+            Dim margin As New Rectangle(10, 10, 300, CInt(Math.Floor(10.2 * New Font("ＭＳ ゴシック", 10).GetHeight(gr))))
+            Dim pages = 0, more = True
+            Do While more
+                Dim e As New Printing.PrintPageEventArgs(gr, margin, New Rectangle(0, 0, 400, 400), New Printing.PageSettings())
+                Com.GetMethod("PDoc_PrintPage").Invoke(Nothing, {Nothing, e})
+                pages += 1
+                more = e.HasMorePages
+            Loop
+            Assert.That({pages, G("Kindex")}, [Is].EqualTo({3, 25}))
+            Assert.That(Enumerable.Range(10, 100).Any(Function(x) bmp.GetPixel(x, 15).A > 0))
+        End Using
+    End Sub
+
     <Test> Sub Job10_EndAsksFirstWhenDataChanged()
         G("KdataChange") = 1
         Run(Sub() Item("menuEnd").PerformClick(), "No")
