@@ -47,7 +47,7 @@ Public Class SolvFCal3
         Dim As_name As String
         Dim ST As String
         Dim Ir As Integer
-        ' Index 0 is never used; rows, columns and entries are numbered 1 to N.
+        ' Index 0 is never used; rows and entries are numbered 1 to N, band columns from 1.
         Dim Kk(0 To SolvFCom.N, 0 To 2 * SolvFCom.Mhalf - 1) As Double
         Dim Ff(0 To SolvFCom.N) As Double
 
