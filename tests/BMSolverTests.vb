@@ -50,22 +50,23 @@ Public Class BMSolverFTests
     <Test> Sub Job7_SolvesAndReports_BadFilesAreReported()
         Dim f = Path.Combine(Dir, "band.dat"), rep = Path.Combine(Dir, "band.rep")
         File.WriteAllText(f, "プログラム名,BMSolverF|t|n,5|m,2|h|h|".Replace("|", vbLf) & Rows5.Replace("|", vbLf))
-        Calc(f, rep)
+        Calc(f)
         Assert.That(Seen.Last(), Does.StartWith("計算確認|計算が終了しました。"))
         Assert.That(Rows(rep, "変数番号、   解").Select(Function(r) r(1)), [Is].EqualTo({1, 2, 3, 4, 5}).Within(0.0001))
 
-        Calc(Path.Combine(Dir, "none.dat"), rep)
+        Calc(Path.Combine(Dir, "none.dat"))
         Assert.That(Seen.Last(), [Is].EqualTo("オープンエラー|入力データファイルが開けません！"))
         File.WriteAllText(f, "プログラム名,BMSolverF" & vbLf & "t" & vbLf & "n,5" & vbLf)
-        Calc(f, rep)
+        Calc(f)
         Assert.That(Seen.Last(), [Is].EqualTo("ファイルエラー|入力データファイルを読み込めません！"))
     End Sub
 
-    Private Sub Calc(data As String, report As String)
+    ''' <summary>計算の実行 after data was loaded: the Calc form proposes the report beside it, named after it.</summary>
+    Private Sub Calc(data As String)
+        Fm = data
         Menu.MenuCal.PerformClick()
         Dim c = Open(Of SolvFCalc)()
-        c.TextBox1.Text = data
-        c.TextBox2.Text = report
+        Assert.That(c.TextBox2.Text, [Is].EqualTo(Path.ChangeExtension(data, ".rep")))
         Run(Sub() c.Button1.PerformClick())
     End Sub
 
@@ -103,22 +104,23 @@ Public Class BMSolverHTests
     <Test> Sub Job7_SolvesAndReports_BadFilesAreReported()
         Dim f = Path.Combine(Dir, "half.dat"), rep = Path.Combine(Dir, "half.rep")
         File.WriteAllText(f, "プログラム名,BMSolverH|t|n,5|m,2|h|h|1,2,-1,1|2,2,-1,0|3,2,-1,0|4,2,-1,0|5,2,0,1".Replace("|", vbLf))
-        Calc(f, rep)
+        Calc(f)
         Assert.That(Seen.Last(), Does.StartWith("計算確認|計算が終了しました。"))
         Assert.That(Rows(rep, "変数番号、   解").Select(Function(r) r(1)), [Is].EqualTo({1, 1, 1, 1, 1}).Within(0.0001))
 
-        Calc(Path.Combine(Dir, "none.dat"), rep)
+        Calc(Path.Combine(Dir, "none.dat"))
         Assert.That(Seen.Last(), [Is].EqualTo("オープンエラー|入力データファイルが開けません！"))
         File.WriteAllText(f, "プログラム名,BMSolverH" & vbLf & "t" & vbLf & "n,5" & vbLf)
-        Calc(f, rep)
+        Calc(f)
         Assert.That(Seen.Last(), [Is].EqualTo("ファイルエラー|入力データファイルを読み込めません！"))
     End Sub
 
-    Private Sub Calc(data As String, report As String)
+    ''' <summary>計算の実行 after data was loaded: the Calc form proposes the report beside it, named after it.</summary>
+    Private Sub Calc(data As String)
+        BMSolverH.SolvHCom.Fm = data
         Menu.MenuCal.PerformClick()
         Dim c = Open(Of BMSolverH.SolvHCalc)()
-        c.TextBox1.Text = data
-        c.TextBox2.Text = report
+        Assert.That(c.TextBox2.Text, [Is].EqualTo(Path.ChangeExtension(data, ".rep")))
         Run(Sub() c.Button1.PerformClick())
     End Sub
 

@@ -43,7 +43,7 @@ Public Class OrdDiffTests
         Dim f = Path.Combine(Dir, "grow.dat"), rep = Path.Combine(Dir, "grow.rep")
         File.WriteAllText(f, "プログラム名,OrdDiffEqua" & vbLf & "t" & vbLf & "次数,0" & vbLf & "h" & vbLf & "h" & vbLf &
                           "a0,0" & vbLf & "b0,0" & vbLf & "b1,1" & vbLf & "b2,0" & vbLf)
-        Calc(f, rep)
+        Calc(f)
         Dim c2 = Open(Of OrdDiffCal2)()
         c2.TextBox1.Text = "0" : c2.TextBox2.Text = "1" : c2.TextBox3.Text = "10" : c2.TextBox4.Text = "1"
         Run(Sub() c2.Button1.PerformClick())
@@ -54,18 +54,19 @@ Public Class OrdDiffTests
         Assert.That(steps.Last()(2), [Is].EqualTo(Math.E).Within(0.0001))
         Assert.That(File.ReadAllText(rep), Does.Match("YMax＝ 2\.718\d*    （X＝ 1）"))
 
-        Calc(Path.Combine(Dir, "none.dat"), rep)
+        Calc(Path.Combine(Dir, "none.dat"))
         Assert.That(Seen.Last(), [Is].EqualTo("オープンエラー|入力データファイルが開けません！"))
         File.WriteAllText(f, "プログラム名,OrdDiffEqua" & vbLf & "t" & vbLf & "次数,0" & vbLf)
-        Calc(f, rep)
+        Calc(f)
         Assert.That(Seen.Last(), [Is].EqualTo("ファイルエラー|入力データファイルを読み込めません！"))
     End Sub
 
-    Private Sub Calc(data As String, report As String)
+    ''' <summary>計算の実行 after data was loaded: the Calc form proposes the report beside it, named after it.</summary>
+    Private Sub Calc(data As String)
+        Fm = data
         Menu.MenuCal.PerformClick()
         Dim c = Open(Of OrdDiffCalc)()
-        c.TextBox1.Text = data
-        c.TextBox2.Text = report
+        Assert.That(c.TextBox2.Text, [Is].EqualTo(Path.ChangeExtension(data, ".rep")))
         Run(Sub() c.Button1.PerformClick())
     End Sub
 

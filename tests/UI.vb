@@ -93,9 +93,9 @@ Module UI
         Return Application.OpenForms.OfType(Of T)().Last()
     End Function
 
-    ''' <summary>A new empty folder without dots in its path (some programs cut names at the first dot).</summary>
+    ''' <summary>A new empty folder with a dot in its name, so that a name cut at the wrong dot shows.</summary>
     Function NewDir() As String
-        Dim d = Path.Combine(Path.GetTempPath(), "eqtest" & Guid.NewGuid().ToString("N"))
+        Dim d = Path.Combine(Path.GetTempPath(), "eq.test" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(d)
         Return d
     End Function

@@ -83,9 +83,8 @@ Module SolvHCom
     Public Sub FileName(ByRef fxx As String, ByRef fxb As String)
         '拡張子を除いたファイル名を返す関数
         Dim i As Integer
-        ' The name is cut at the first dot anywhere in the string, so "a.b.csv" gives "a".
-        i = InStr(fxx, ".")
-        If i > 0 Then
+        i = InStrRev(fxx, ".")
+        If i > InStrRev(fxx, "\") Then
             fxb = Left(fxx, i - 1)
         Else
             fxb = fxx

@@ -103,10 +103,8 @@ Module OrdDiffCom
     Public Sub FileName(ByRef fxx As String, ByRef fxb As String)
         Dim k As Integer
 
-        ' InStr is 1-based and finds the first dot anywhere in the path, so "run.dat" gives k=4
-        ' and "run".
-        k = InStr(fxx, ".")
-        If k > 0 Then
+        k = InStrRev(fxx, ".")
+        If k > InStrRev(fxx, "\") Then
             fxb = Left(fxx, k - 1)
         Else
             fxb = fxx

@@ -104,9 +104,8 @@ Module SolvFCom
     Public Sub FileName(ByRef fxx As String, ByRef fxb As String)
         Dim K As Integer
 
-        ' Cuts at the first dot, so "a.b.txt" gives "a".
-        K = InStr(fxx, ".")
-        If K > 0 Then
+        K = InStrRev(fxx, ".")
+        If K > InStrRev(fxx, "\") Then
             fxb = Left(fxx, K - 1)
         Else
             fxb = fxx
