@@ -47,6 +47,23 @@ Public Class BMSolverFTests
         Assert.That({N, Mhalf, Tk(5, 1), Tf(5)}, [Is].EqualTo({5, 2, -2, 12}))
     End Sub
 
+    <Test> Sub Dat2_PastesTwoLfRowsIntoTwoRows_UndoPutsTheOldValuesBack()
+        N = 0 : Mhalf = 0 : Tk = Nothing
+        Menu.MenuFile1.PerformClick()
+        Dim d1 = Open(Of SolvFDat1)()
+        d1.TextBox2.Text = "3"
+        d1.TextBox3.Text = "2"
+        d1.Button1.PerformClick()
+        Dim d2 = Open(Of SolvFDat2)()
+        d2.DataGrid1.CurrentCell = d2.DataGrid1(1, 0)
+        Clipboard.SetText("4" & vbTab & "1" & vbLf & "-2" & vbTab & "4")
+        d2.Button4.PerformClick()
+        Assert.That({Tk(1, 2), Tk(1, 3), Tk(2, 1), Tk(2, 2)}, [Is].EqualTo({4, 1, -2, 4}))
+        Assert.That(d2.DataGrid1.RowCount, [Is].EqualTo(3))
+        d2.Button5.PerformClick()
+        Assert.That({Tk(1, 2), Tk(1, 3), Tk(2, 1), Tk(2, 2)}, [Is].EqualTo({0, 0, 0, 0}))
+    End Sub
+
     <Test> Sub Job7_SolvesAndReports_BadFilesAreReported()
         Dim f = Path.Combine(Dir, "band.dat"), rep = Path.Combine(Dir, "band.rep")
         File.WriteAllText(f, "プログラム名,BMSolverF|t|n,5|m,2|h|h|".Replace("|", vbLf) & Rows5.Replace("|", vbLf))

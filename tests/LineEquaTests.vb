@@ -42,6 +42,22 @@ Public Class LineEquaTests
         Assert.That({Tk(1, 3), Tk(3, 2), Tf(3)}, [Is].EqualTo({5, 5, 27}))
     End Sub
 
+    <Test> Sub Dat2_PastesTwoLfRowsIntoTwoRows_UndoPutsTheOldValuesBack()
+        N = 0 : Tk = Nothing : Tf = Nothing
+        Menu.MenuFile1.PerformClick()
+        Dim d1 = Open(Of LineEqDat1)()
+        d1.TextBox2.Text = "2"
+        d1.Button1.PerformClick()
+        Dim d2 = Open(Of LineEqDat2)()
+        d2.DataGrid1.CurrentCell = d2.DataGrid1(1, 0)
+        Clipboard.SetText("11" & vbTab & "12" & vbTab & "13" & vbLf & "21" & vbTab & "22" & vbTab & "23")
+        d2.Button4.PerformClick()
+        Assert.That({Tk(1, 1), Tf(1), Tk(2, 1), Tf(2)}, [Is].EqualTo({11, 13, 21, 23}))
+        Assert.That(d2.DataGrid1.RowCount, [Is].EqualTo(2))
+        d2.Button5.PerformClick()
+        Assert.That({Tk(1, 1), Tf(1), Tk(2, 1), Tf(2)}, [Is].EqualTo({0, 0, 0, 0}))
+    End Sub
+
     <Test> Sub Job7_CalcSolvesAndReports_SingularSystemAndBadFilesAreReported()
         Dim f = Path.Combine(Dir, "eq.dat"), rep = Path.Combine(Dir, "eq.rep")
         File.WriteAllText(f, "プログラム名,LineEqua" & vbLf & "t" & vbLf & "変数の数,3" & vbLf & "h" & vbLf & "h" & vbLf &

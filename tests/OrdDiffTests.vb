@@ -39,6 +39,22 @@ Public Class OrdDiffTests
         Assert.That({N, A(1), B(1)}, [Is].EqualTo({1, 0.5, 1}))
     End Sub
 
+    <Test> Sub Dat2_PastesTwoLfRowsIntoTwoRows_UndoPutsTheOldValuesBack()
+        N = 0 : A = Nothing
+        Menu.MenuFile1.PerformClick()
+        Dim d1 = Open(Of OrdDifDat1)()
+        d1.TextBox2.Text = "1"
+        d1.Button1.PerformClick()
+        Dim d2 = Open(Of OldDiffDat2)()
+        d2.DataGrid1.CurrentCell = d2.DataGrid1(1, 0)
+        Clipboard.SetText("3" & vbLf & "4")
+        d2.Button4.PerformClick()
+        Assert.That(A, [Is].EqualTo({3, 4}))
+        Assert.That(d2.DataGrid1.RowCount, [Is].EqualTo(2))
+        d2.Button5.PerformClick()
+        Assert.That(A, [Is].EqualTo({0, 0}))
+    End Sub
+
     <Test> Sub Job7_IntegratesAndReports_BadFilesAreReported()
         Dim f = Path.Combine(Dir, "grow.dat"), rep = Path.Combine(Dir, "grow.rep")
         File.WriteAllText(f, "プログラム名,OrdDiffEqua" & vbLf & "t" & vbLf & "次数,0" & vbLf & "h" & vbLf & "h" & vbLf &

@@ -28,7 +28,7 @@ Public Class PowerEquaTests
         Enter(d.DataGrid1, 1, 1, "11")
         d.TextBox2.Text = "3"
         d.Button1.PerformClick()
-        Assert.That(d.DataGrid1.RowCount - If(d.DataGrid1.AllowUserToAddRows, 1, 0), [Is].EqualTo(4))
+        Assert.That(d.DataGrid1.RowCount, [Is].EqualTo(4))
         Assert.That(CStr(d.DataGrid1(1, 1).Value), [Is].EqualTo("11"))
         Enter(d.DataGrid1, 1, 2, "-6")
         Enter(d.DataGrid1, 1, 3, "1")

@@ -74,8 +74,8 @@ Public Class LineEqDat2
         Dim I, J, IX, JX, RowMax, ColMax, RowBui, ColBui, IIS, rowi As Integer
         Dim Records() As String
         Dim Fields() As String
-        ' Line feeds are stripped first, so CRLF rows split on CR alone.
-        Dim RowC() As Char = {ControlChars.Cr}
+        ' Carriage returns are stripped first, so CRLF and LF rows split on LF alone.
+        Dim RowC() As Char = {ControlChars.Lf}
         Dim ColC() As Char = {ControlChars.Tab, ","c}
 
         ' クリップボードにテキスト形式のデータがない場合
@@ -86,7 +86,7 @@ Public Class LineEqDat2
         End If
 
         ' クリップボードのデータ取得
-        Records = Clipboard.GetText().Replace(vbLf, "").Split(RowC)
+        Records = Clipboard.GetText().Replace(vbCr, "").Split(RowC)
 
         ' 行数
         RowBui = Records.Length

@@ -122,6 +122,7 @@ Partial Class PowerEqDat1
         'DataGrid1
         '
         Me.DataGrid1.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.ColumnHeader
+        Me.DataGrid1.AllowUserToAddRows = False
         Me.DataGrid1.Location = New System.Drawing.Point(24, 96)
         Me.DataGrid1.Name = "DataGrid1"
         Me.DataGrid1.RowTemplate.Height = 21

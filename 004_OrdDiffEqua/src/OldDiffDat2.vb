@@ -96,16 +96,16 @@ Public Class OldDiffDat2
         Dim Lang As Integer, Iy As Integer, Ix As Integer
         Dim Ia As Integer, Ja As Integer, Rowx As Integer, Coly As Integer
         Dim Base() As String, R() As String
-        Dim CRLF() As Char = New Char(0) {ControlChars.Cr}
+        Dim CRLF() As Char = New Char(0) {ControlChars.Lf}
         Dim Delim() As Char = New Char() {ControlChars.Tab, ","c}
 
         If Clipboard.GetDataObject.GetDataPresent(DataFormats.Text) = False Then
             MsgBox("クリップボードのデータ形式が違います！", , "データエラー")
             Exit Sub
         Else
-            ' Line feeds are dropped and the text is split on carriage returns, so both CR LF and
-            ' bare CR line endings give one element per pasted row.
-            Base = Clipboard.GetText.Replace(ControlChars.Lf, "").Split(CRLF)
+            ' Carriage returns are dropped and the text is split on line feeds, so both CR LF and
+            ' bare LF line endings give one element per pasted row.
+            Base = Clipboard.GetText.Replace(ControlChars.Cr, "").Split(CRLF)
             '行数を得る
             Iy = Base.Length
             '列数を得る

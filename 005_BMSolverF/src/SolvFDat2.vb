@@ -147,15 +147,15 @@ Public Class SolvFDat2
         Dim RowTop, ColTop, RRstart, RRfin, CCnum As Integer
 
         '貼り付け対象のデータの読み取り
-        Dim delm1() As Char = {vbCr}
+        Dim delm1() As Char = {vbLf}
         Dim delm2() As Char = {vbTab, ","}
         Dim data1 As IDataObject
         Dim LOKAL1() As String
         Dim LOKAL2() As String
         data1 = Clipboard.GetDataObject()
         If data1.GetDataPresent(DataFormats.Text) Then
-            ' Removing LF makes CRLF line ends split on CR alone. Each element is one pasted row.
-            LOKAL1 = Clipboard.GetText().Replace(vbLf, "").Split(delm1)
+            ' Removing CR makes CRLF line ends split on LF alone. Each element is one pasted row.
+            LOKAL1 = Clipboard.GetText().Replace(vbCr, "").Split(delm1)
             RRfin = LOKAL1.Length
 
             ColTop = DataGrid1.CurrentCell.ColumnIndex
