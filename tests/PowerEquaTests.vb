@@ -55,6 +55,18 @@ Public Class PowerEquaTests
         Calc(f, rep, "4", "5")
         Assert.That(Seen.Last(), Does.EndWith("X範囲内に解は見つかりませんでした。"))
 
+        ' x^4 - 10x^2 + 9: the root 3 lies exactly on XU.
+        File.WriteAllText(f, "プログラム名,PowerEqua|t|方程式の次数,4|h|h|a0,9|a1,0|a2,-10|a3,0|a4,1".Replace("|", vbLf))
+        Calc(f, rep, "0", "3")
+        Assert.That(Rows(rep, "解番号、   解、   f(解)").Select(Function(r) r(1)), [Is].EqualTo({1, 3}))
+        Assert.That(Seen.Last(), Does.EndWith(" 2,    3,    0"))
+
+        ' x^10 - 1 in one step: regula falsi gives up, which is said, and is no "no root".
+        File.WriteAllText(f, "プログラム名,PowerEqua|t|方程式の次数,10|h|h|a0,-1|a1,0|a2,0|a3,0|a4,0|a5,0|a6,0|a7,0|a8,0|a9,0|a10,1".Replace("|", vbLf))
+        Calc(f, rep, "0", "1.5", "1.5")
+        Assert.That(Seen.Last(), Does.EndWith("X＝ 0 ～ 1.5  収束しません"))
+        Assert.That(File.ReadAllText(rep), Does.Contain("X＝ 0 ～ 1.5  収束しません").And.Not.Contain("見つかりません"))
+
         Calc(Path.Combine(Dir, "none.dat"), rep, "", "")
         Assert.That(Seen.Last(), [Is].EqualTo("オープンエラー|入力データファイルが開けません！"))
         File.WriteAllText(f, "プログラム名,PowerEqua" & vbLf & "t" & vbLf & "方程式の次数,3" & vbLf)
@@ -62,8 +74,8 @@ Public Class PowerEquaTests
         Assert.That(Seen.Last(), [Is].EqualTo("ファイルエラー|入力データファイルを読み込めません！"))
     End Sub
 
-    ''' <summary>計算の実行 with the given files, then PowerEqCal2 with the range from xl to xu.</summary>
-    Private Sub Calc(data As String, report As String, xl As String, xu As String)
+    ''' <summary>計算の実行 with the given files, then PowerEqCal2 with the range from xl to xu in steps of dx.</summary>
+    Private Sub Calc(data As String, report As String, xl As String, xu As String, Optional dx As String = "0.5")
         Menu.MenuCal.PerformClick()
         Dim c = Open(Of PowerEqCalc)()
         c.TextBox1.Text = data
@@ -73,7 +85,7 @@ Public Class PowerEquaTests
         If c2 Is Nothing Then Return
         c2.TextBox1.Text = xl
         c2.TextBox2.Text = xu
-        c2.TextBox3.Text = "0.5"
+        c2.TextBox3.Text = dx
         c2.TextBox4.Text = "0.0001"
         Run(Sub() c2.Button1.PerformClick())
     End Sub

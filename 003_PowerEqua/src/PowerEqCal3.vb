@@ -36,7 +36,7 @@ Public Class PowerEqCal3
     ''' </summary>
     Private Sub PowerEqCal3_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim X, Xn, Xroot, Fl, Fr As Single
-        Dim Kh, Nroot As Integer
+        Dim Kh, Nroot, Nfail As Integer
         Dim As_name As String
         Dim ST As String
         Dim Sw As StreamWriter
@@ -67,12 +67,20 @@ Public Class PowerEqCal3
                     Nroot = Nroot + 1
                     ResFile1(Nroot, Xroot, Sw)
                 Else
-                    Sw.WriteLine("X＝" & Str$(X) & " ～" & Str$(Xn) & "  収束しません")
+                    Nfail = Nfail + 1
+                    As_name = "X＝" & Str$(X) & " ～" & Str$(Xn) & "  収束しません"
+                    Sw.WriteLine(As_name)
+                    PowerEqCom.CalcRes = PowerEqCom.CalcRes & vbCrLf & As_name
                 End If
             End If
             X = Xn
         Loop
-        If Nroot = 0 Then
+        ' XU is no step's left end, so a root lying exactly on it is taken here.
+        If PowerEqCom.EquaValue(PowerEqCom.XU) = 0 Then
+            Nroot = Nroot + 1
+            ResFile1(Nroot, PowerEqCom.XU, Sw)
+        End If
+        If Nroot + Nfail = 0 Then
             As_name = "X範囲内に解は見つかりませんでした。"
             Sw.WriteLine(As_name)
             PowerEqCom.CalcRes = PowerEqCom.CalcRes & vbCrLf & As_name
