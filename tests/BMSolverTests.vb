@@ -52,16 +52,18 @@ Public Class BMSolverFTests
         Menu.MenuFile1.PerformClick()
         Dim d1 = Open(Of SolvFDat1)()
         d1.TextBox2.Text = "3"
-        d1.TextBox3.Text = "2"
+        d1.TextBox3.Text = "3"
         d1.Button1.PerformClick()
         Dim d2 = Open(Of SolvFDat2)()
+        Enter(d2.DataGrid1, 1, 2, "7")
         d2.DataGrid1.CurrentCell = d2.DataGrid1(1, 0)
-        Clipboard.SetText("4" & vbTab & "1" & vbLf & "-2" & vbTab & "4")
+        ' As a spreadsheet copies it, the block ends in a line break; the row below keeps its value.
+        Clipboard.SetText("4" & vbTab & "1" & vbLf & "-2" & vbTab & "4" & vbLf)
         d2.Button4.PerformClick()
-        Assert.That({Tk(1, 2), Tk(1, 3), Tk(2, 1), Tk(2, 2)}, [Is].EqualTo({4, 1, -2, 4}))
+        Assert.That({Tk(1, 3), Tk(1, 4), Tk(2, 2), Tk(2, 3), Tk(3, 1)}, [Is].EqualTo({4, 1, -2, 4, 7}))
         Assert.That(d2.DataGrid1.RowCount, [Is].EqualTo(3))
         d2.Button5.PerformClick()
-        Assert.That({Tk(1, 2), Tk(1, 3), Tk(2, 1), Tk(2, 2)}, [Is].EqualTo({0, 0, 0, 0}))
+        Assert.That({Tk(1, 3), Tk(1, 4), Tk(2, 2), Tk(2, 3), Tk(3, 1)}, [Is].EqualTo({0, 0, 0, 0, 7}))
     End Sub
 
     <Test> Sub Job7_SolvesAndReports_BadFilesAreReported()

@@ -46,16 +46,18 @@ Public Class LineEquaTests
         N = 0 : Tk = Nothing : Tf = Nothing
         Menu.MenuFile1.PerformClick()
         Dim d1 = Open(Of LineEqDat1)()
-        d1.TextBox2.Text = "2"
+        d1.TextBox2.Text = "3"
         d1.Button1.PerformClick()
         Dim d2 = Open(Of LineEqDat2)()
+        Enter(d2.DataGrid1, 1, 2, "31")
         d2.DataGrid1.CurrentCell = d2.DataGrid1(1, 0)
-        Clipboard.SetText("11" & vbTab & "12" & vbTab & "13" & vbLf & "21" & vbTab & "22" & vbTab & "23")
+        ' As a spreadsheet copies it, the block ends in a line break; the row below keeps its value.
+        Clipboard.SetText("11" & vbTab & "12" & vbTab & "13" & vbTab & "14" & vbLf & "21" & vbTab & "22" & vbTab & "23" & vbTab & "24" & vbLf)
         d2.Button4.PerformClick()
-        Assert.That({Tk(1, 1), Tf(1), Tk(2, 1), Tf(2)}, [Is].EqualTo({11, 13, 21, 23}))
-        Assert.That(d2.DataGrid1.RowCount, [Is].EqualTo(2))
+        Assert.That({Tk(1, 1), Tf(1), Tk(2, 1), Tf(2), Tk(3, 1)}, [Is].EqualTo({11, 14, 21, 24, 31}))
+        Assert.That(d2.DataGrid1.RowCount, [Is].EqualTo(3))
         d2.Button5.PerformClick()
-        Assert.That({Tk(1, 1), Tf(1), Tk(2, 1), Tf(2)}, [Is].EqualTo({0, 0, 0, 0}))
+        Assert.That({Tk(1, 1), Tf(1), Tk(2, 1), Tf(2), Tk(3, 1)}, [Is].EqualTo({0, 0, 0, 0, 31}))
     End Sub
 
     <Test> Sub Job7_CalcSolvesAndReports_SingularSystemAndBadFilesAreReported()

@@ -40,19 +40,26 @@ Public Class OrdDiffTests
     End Sub
 
     <Test> Sub Dat2_PastesTwoLfRowsIntoTwoRows_UndoPutsTheOldValuesBack()
-        N = 0 : A = Nothing
+        N = 0 : A = Nothing : B = New Single(2) {}
         Menu.MenuFile1.PerformClick()
         Dim d1 = Open(Of OrdDifDat1)()
-        d1.TextBox2.Text = "1"
+        d1.TextBox2.Text = "2"
         d1.Button1.PerformClick()
         Dim d2 = Open(Of OldDiffDat2)()
+        Enter(d2.DataGrid1, 1, 2, "5")
         d2.DataGrid1.CurrentCell = d2.DataGrid1(1, 0)
-        Clipboard.SetText("3" & vbLf & "4")
+        ' As a spreadsheet copies it, the block ends in a line break; the row below keeps its value.
+        Clipboard.SetText("3" & vbLf & "4" & vbLf)
         d2.Button4.PerformClick()
-        Assert.That(A, [Is].EqualTo({3, 4}))
-        Assert.That(d2.DataGrid1.RowCount, [Is].EqualTo(2))
+        Assert.That(A, [Is].EqualTo({3, 4, 5}))
+        Assert.That(d2.DataGrid1.RowCount, [Is].EqualTo(3))
         d2.Button5.PerformClick()
-        Assert.That(A, [Is].EqualTo({0, 0}))
+        Assert.That(A, [Is].EqualTo({0, 0, 5}))
+
+        ' The a stage's undo does not reach the b stage.
+        d2.Button1.PerformClick()
+        d2.Button5.PerformClick()
+        Assert.That(B, [Is].EqualTo({0, 0, 0}))
     End Sub
 
     <Test> Sub Job7_IntegratesAndReports_BadFilesAreReported()

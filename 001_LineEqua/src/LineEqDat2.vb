@@ -90,6 +90,8 @@ Public Class LineEqDat2
 
         ' 行数
         RowBui = Records.Length
+        ' A block copied from a spreadsheet ends in a line break, which leaves one empty last record.
+        If Records(RowBui - 1) = "" Then RowBui = RowBui - 1
         ' 列数
         ColBui = DataGrid1.CurrentCell.ColumnIndex ' セルの列インデックス
         ' 行数

@@ -108,6 +108,9 @@ Public Class OldDiffDat2
             Base = Clipboard.GetText.Replace(ControlChars.Cr, "").Split(CRLF)
             '行数を得る
             Iy = Base.Length
+            ' A block copied from a spreadsheet ends in a line break, which leaves one empty last
+            ' element.
+            If Base(Iy - 1) = "" Then Iy = Iy - 1
             '列数を得る
             ColNum = DataGrid1.CurrentCell.ColumnIndex
             Rowx = DataGrid1.CurrentCell.RowIndex
@@ -180,6 +183,10 @@ Public Class OldDiffDat2
         ' to OrdDifDat1.
         Me.KStage = Me.KStage + 1
         If Me.KStage < 2 Then
+            ' The undo buffer and the scroll row belong to the first stage's grid, so they are
+            ' dropped before the three b rows are shown.
+            DataBuf = Nothing
+            Inum = 0
             BDatDisp()
         Else
             Dim Frm As New OrdDifDat1

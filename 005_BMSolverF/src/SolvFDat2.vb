@@ -157,6 +157,9 @@ Public Class SolvFDat2
             ' Removing CR makes CRLF line ends split on LF alone. Each element is one pasted row.
             LOKAL1 = Clipboard.GetText().Replace(vbCr, "").Split(delm1)
             RRfin = LOKAL1.Length
+            ' A block copied from a spreadsheet ends in a line break, which leaves one empty last
+            ' element.
+            If LOKAL1(RRfin - 1) = "" Then RRfin = RRfin - 1
 
             ColTop = DataGrid1.CurrentCell.ColumnIndex
             RowTop = DataGrid1.CurrentCell.RowIndex
