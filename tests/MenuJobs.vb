@@ -85,6 +85,22 @@ Public Class MenuJobs
         Run(Sub() Item("MenuFile0").PerformClick(), other)
         Assert.That(Seen, Has.Member("データエラー|データファイルが違います！"))
         Assert.That(G("Title"), [Is].EqualTo("Loaded"))
+
+        Dim empty = Path.Combine(Dir, "e.dat")
+        File.WriteAllText(empty, "")
+        Seen.Clear()
+        Run(Sub() Item("MenuFile0").PerformClick(), empty)
+        Assert.That(Seen, [Is].EqualTo({"データエラー|データファイルが違います！"}))
+
+        ' A file that can't be opened is reported once, and is not read or listed.
+        Dim locked = DataFile("l.dat", "Locked")
+        Seen.Clear()
+        G("KdataBackup") = 0
+        Using lock As New FileStream(locked, FileMode.Open, FileAccess.Read, FileShare.None)
+            Run(Sub() Item("MenuFile0").PerformClick(), locked)
+        End Using
+        Assert.That(Seen, [Is].EqualTo({"オープンエラー|指定されたデータファイルが開けません！"}))
+        Assert.That(CType(G("UFileA"), String())(1), [Is].EqualTo(empty))
     End Sub
 
     <Test> Sub Job4_SaveWritesTheDataFile()
@@ -114,7 +130,11 @@ Public Class MenuJobs
         Run(Sub() Item("MenuFile0").PerformClick(), a)
         GetType(MenuItem).GetMethod("OnPopup", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Item("UseFileA"), {EventArgs.Empty})
         Assert.That(Item("UseFileA2").Text, [Is].EqualTo("2: " & b))
-        Run(Sub() Item("UseFileA2").PerformClick(), b)
+        G("KdataChange") = 1
+        Run(Sub() Item("UseFileA2").PerformClick(), "No")
+        Assert.That(Seen.Last(), Does.EndWith("ファイルが変更されていますが、保存なしでよいですか？"))
+        Assert.That(G("Title"), [Is].EqualTo("A"))
+        Run(Sub() Item("UseFileA2").PerformClick(), "Yes", b)
         Assert.That(G("Title"), [Is].EqualTo("B"))
         Assert.That(CType(G("UFileA"), String()).Skip(1).Take(2), [Is].EqualTo({b, a}))
     End Sub

@@ -34,6 +34,7 @@ Public Class AnalDat6
             KdataChange = 0
         Catch ex As Exception
             MsgBox("入力データファイルを読み込めません！", , "ファイルエラー")
+            KfileOK = 0
             Close()
         End Try
 
@@ -74,6 +75,7 @@ Public Class AnalDat6
                     fx.Close()
                 Catch
                     MsgBox("指定されたデータファイルが開けません！", , "オープンエラー")
+                    KfileOK = 0
                     Close()
                 End Try
             End If
@@ -90,6 +92,8 @@ Public Class AnalDat6
         If KfileOK > 0 Then
             If InOut = 0 Then
                 DfileIn()
+                ' A file that could not be read is not listed or kept as the last one used.
+                If KfileOK = 0 Then Exit Sub
             Else
                 DfileOutU(Fm)
                 KdataChange = 0

@@ -135,6 +135,7 @@ Module LineEquaCom
         Else
             e.HasMorePages = False
         End If
+        myFont.Dispose()
 
 
     End Sub
@@ -150,34 +151,42 @@ Module LineEquaCom
         Dim temp() As String
         Dim i, j As Integer
 
-        'データファイルの種類とバージョンを読み込み、確認する
-        fys = fx.ReadLine()
-        temp = fys.Split(New Char() {","c})
-        If temp(1) <> "LineEqua" Then
-            MsgBox("データファイルが違います！", , "データエラー")
-            fx.Close()
-            Exit Sub
-        End If
+        Try
+            'データファイルの種類とバージョンを読み込み、確認する
+            fys = fx.ReadLine()
+            ' A comma is added so that a first line with none, or an empty file, reads as a wrong file.
+            temp = (fys & ",").Split(New Char() {","c})
+            If temp(1) <> "LineEqua" Then
+                MsgBox("データファイルが違います！", , "データエラー")
+                fx.Close()
+                Exit Sub
+            End If
 
-        Title = fx.ReadLine()
-        fys = fx.ReadLine()
-        temp = fys.Split(New Char() {","c})
-        N = temp(1)
-        ReDim Tk(N, N), Tf(N)
-        fys = fx.ReadLine()
-        fys = fx.ReadLine()
-
-        For i = 1 To N
+            Title = fx.ReadLine()
             fys = fx.ReadLine()
             temp = fys.Split(New Char() {","c})
-            For j = 1 To N
-                ' Field 0 holds the row number and is skipped; the right-hand side is field N+1.
-                Tk(i, j) = temp(j)
-            Next j
-            Tf(i) = temp(N + 1)
-        Next i
+            N = temp(1)
+            ReDim Tk(N, N), Tf(N)
+            fys = fx.ReadLine()
+            fys = fx.ReadLine()
 
-        fx.Close()
+            For i = 1 To N
+                fys = fx.ReadLine()
+                temp = fys.Split(New Char() {","c})
+                For j = 1 To N
+                    ' Field 0 holds the row number and is skipped; the right-hand side is field N+1.
+                    Tk(i, j) = temp(j)
+                Next j
+                Tf(i) = temp(N + 1)
+            Next i
+
+            fx.Close()
+        Catch
+            ' A short or malformed file makes the reading fail; the reader is closed before
+            ' the error goes on to the caller.
+            fx.Close()
+            Throw
+        End Try
 
     End Sub
 

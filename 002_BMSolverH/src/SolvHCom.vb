@@ -24,34 +24,42 @@ Module SolvHCom
         Dim Aline() As String
         Dim m, k As Integer
         Dim ioTxt As IO.StreamReader = New IO.StreamReader(fxx)
-        ' The first line's second field must be the program name, matching what DfileOutU writes.
-        Aline = ioTxt.ReadLine.Split(",")
-        If Aline(1) <> "BMSolverH" Then
-            MsgBox("データファイルが違います！", MsgBoxStyle.OkOnly, "データエラー")
-            ioTxt.Close()
-            Exit Sub
-        End If
-        Title = ioTxt.ReadLine
-        '二次元配列に納める。
-        '点数の読み込み
-        Aline = ioTxt.ReadLine.Split(",")
-        N = CInt(Aline(1))
-        Aline = ioTxt.ReadLine.Split(",")
-        Mhalf = CInt(Aline(1))
-        ' Arrays are used from index 1, and index 0 is left unused.
-        ReDim Tk(N, Mhalf), Tf(N)
-        ' These two heading lines are skipped. Each row holds the row number, then Mhalf
-        ' coefficients, then the right side.
-        ioTxt.ReadLine()
-        ioTxt.ReadLine()
-        For k = 1 To N
+        Try
+            ' The first line's second field must be the program name, matching what DfileOutU writes.
+            ' A comma is added so that a first line with none, or an empty file, reads as a wrong file.
+            Aline = (ioTxt.ReadLine & ",").Split(",")
+            If Aline(1) <> "BMSolverH" Then
+                MsgBox("データファイルが違います！", MsgBoxStyle.OkOnly, "データエラー")
+                ioTxt.Close()
+                Exit Sub
+            End If
+            Title = ioTxt.ReadLine
+            '二次元配列に納める。
+            '点数の読み込み
             Aline = ioTxt.ReadLine.Split(",")
-            For m = 1 To Mhalf
-                Tk(k, m) = CSng(Aline(m))
-            Next m
-            Tf(k) = CSng(Aline(Mhalf + 1))
-        Next k
-        ioTxt.Close()
+            N = CInt(Aline(1))
+            Aline = ioTxt.ReadLine.Split(",")
+            Mhalf = CInt(Aline(1))
+            ' Arrays are used from index 1, and index 0 is left unused.
+            ReDim Tk(N, Mhalf), Tf(N)
+            ' These two heading lines are skipped. Each row holds the row number, then Mhalf
+            ' coefficients, then the right side.
+            ioTxt.ReadLine()
+            ioTxt.ReadLine()
+            For k = 1 To N
+                Aline = ioTxt.ReadLine.Split(",")
+                For m = 1 To Mhalf
+                    Tk(k, m) = CSng(Aline(m))
+                Next m
+                Tf(k) = CSng(Aline(Mhalf + 1))
+            Next k
+            ioTxt.Close()
+        Catch
+            ' A short or malformed file makes the reading fail; the reader is closed before
+            ' the error goes on to the caller.
+            ioTxt.Close()
+            Throw
+        End Try
     End Sub
 
     Public Sub DfileOutU(ByVal fxx As String)
@@ -144,6 +152,7 @@ Module SolvHCom
         Else
             e.HasMorePages = False
         End If
+        prFont.Dispose()
     End Sub
 
     ''' <summary>

@@ -21,6 +21,7 @@ Public Class AnalDat6
             KdataChange = 0
         Catch ex As Exception
             MsgBox("入力データファイルを読み込めません！", MsgBoxStyle.OkOnly, "ファイルエラー")
+            KfileOK = 0
             Me.Close()
         End Try
     End Sub
@@ -53,6 +54,7 @@ Public Class AnalDat6
                     oReader.Close()
                 Catch
                     MsgBox("指定されたデータファイルが開けません！", MsgBoxStyle.OkOnly, "オープンエラー")
+                    KfileOK = 0
                     Me.Close()
                 End Try
             End If
@@ -69,6 +71,8 @@ Public Class AnalDat6
         If KfileOK > 0 Then
             If InOut = 0 Then
                 Call DfileIn()
+                ' A file that could not be read is not listed or kept as the last one used.
+                If KfileOK = 0 Then Exit Sub
             Else
                 Call DfileOutU(Fm)
                 KdataChange = 0

@@ -22,29 +22,37 @@ Module PowerEqCom
         Dim Lx() As String, Tmpin As String
         Dim Ix As Integer
         '=================================
-        Tmpin = DReader.ReadLine
-        Lx = Tmpin.Split(",")
-        If Lx(1) <> "PowerEqua" Then
-            MsgBox("データファイルが違います！", MsgBoxStyle.OkOnly, "データエラー")
-            DReader.Close()
-            Exit Sub
-        End If
-        Title = DReader.ReadLine
-        '--------------------------------------
-        Tmpin = DReader.ReadLine
-        Lx = Tmpin.Split(",")
-        N = Lx(1)
-        ' A holds N+1 coefficients, indexes 0 to N.
-        ReDim A(N)
-        '--------------------------------------
-        DReader.ReadLine()
-        DReader.ReadLine()
-        For Ix = 0 To N
+        Try
+            Tmpin = DReader.ReadLine
+            ' A comma is added so that a first line with none, or an empty file, reads as a wrong file.
+            Lx = (Tmpin & ",").Split(",")
+            If Lx(1) <> "PowerEqua" Then
+                MsgBox("データファイルが違います！", MsgBoxStyle.OkOnly, "データエラー")
+                DReader.Close()
+                Exit Sub
+            End If
+            Title = DReader.ReadLine
+            '--------------------------------------
             Tmpin = DReader.ReadLine
             Lx = Tmpin.Split(",")
-            A(Ix) = Lx(1)
-        Next Ix
-        DReader.Close()
+            N = Lx(1)
+            ' A holds N+1 coefficients, indexes 0 to N.
+            ReDim A(N)
+            '--------------------------------------
+            DReader.ReadLine()
+            DReader.ReadLine()
+            For Ix = 0 To N
+                Tmpin = DReader.ReadLine
+                Lx = Tmpin.Split(",")
+                A(Ix) = Lx(1)
+            Next Ix
+            DReader.Close()
+        Catch
+            ' A short or malformed file makes the reading fail; the reader is closed before
+            ' the error goes on to the caller.
+            DReader.Close()
+            Throw
+        End Try
     End Sub
     ''' <summary>
     ''' Writes the same layout that DfileInputU reads back.
@@ -150,6 +158,7 @@ Module PowerEqCom
         Else
             e.HasMorePages = False
         End If
+        Font.Dispose()
     End Sub
     '-----------------------------------
     Public Sub ReguFalsCal(ByRef kh As Integer, ByVal eps As Single, ByRef xanswer As Single, ByVal xleft As Single, ByVal xright As Single)

@@ -23,6 +23,7 @@ Public Class AnalDat6
             KdataChange = 0
         Catch ex As Exception
             MsgBox("入力データファイルを読み込めません！", , "ファイルエラー")
+            KfileOK = 0
             Me.Close()
         End Try
     End Sub
@@ -58,6 +59,7 @@ Public Class AnalDat6
                     fxs.Close()
                 Catch ex As Exception
                     MsgBox("指定されたデータファイルが開けません！", , "オープンエラー")
+                    KfileOK = 0
                     Me.Close()
                 End Try
             End If
@@ -74,6 +76,8 @@ Public Class AnalDat6
         If KfileOK > 0 Then
             If InOut = 0 Then
                 Call DfileIn()
+                ' A file that could not be read is not listed or kept as the last one used.
+                If KfileOK = 0 Then Exit Sub
             Else
                 DfileOutU(Fm)
                 KdataChange = 0

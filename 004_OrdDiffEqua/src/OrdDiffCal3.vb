@@ -149,6 +149,7 @@ Public Class OrdDiffCal3
                 End If
             End If
         Next i
+        g.Dispose() : f.Dispose() : sb.Dispose()
         ResFile2(SwK)
 
         TimCal(1, TimCh)

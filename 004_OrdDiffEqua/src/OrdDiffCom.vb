@@ -28,27 +28,35 @@ Module OrdDiffCom
         Dim k As Integer
 
         fxs = New System.IO.StreamReader(fxx)
-        fza = fxs.ReadLine().Split(","c)
-        If fza(1) <> "OrdDiffEqua" Then
-            MsgBox("データファイルが違います！", , "データエラー")
-            fxs.Close()
-            Return
-        End If
-        Title = fxs.ReadLine()
-        fza = fxs.ReadLine().Split(","c)
-        N = fza(1)
-        ReDim A(N)
-        fxs.ReadLine()
-        fxs.ReadLine()
-        For k = 0 To N
-            fza = fxs.ReadLine.Split(","c)
-            A(k) = fza(1)
-        Next k
-        For k = 0 To 2
+        Try
+            ' A comma is added so that a first line with none, or an empty file, reads as a wrong file.
+            fza = (fxs.ReadLine() & ",").Split(","c)
+            If fza(1) <> "OrdDiffEqua" Then
+                MsgBox("データファイルが違います！", , "データエラー")
+                fxs.Close()
+                Return
+            End If
+            Title = fxs.ReadLine()
             fza = fxs.ReadLine().Split(","c)
-            B(k) = fza(1)
-        Next k
-        fxs.Close()
+            N = fza(1)
+            ReDim A(N)
+            fxs.ReadLine()
+            fxs.ReadLine()
+            For k = 0 To N
+                fza = fxs.ReadLine.Split(","c)
+                A(k) = fza(1)
+            Next k
+            For k = 0 To 2
+                fza = fxs.ReadLine().Split(","c)
+                B(k) = fza(1)
+            Next k
+            fxs.Close()
+        Catch
+            ' A short or malformed file makes the reading fail; the reader is closed before
+            ' the error goes on to the caller.
+            fxs.Close()
+            Throw
+        End Try
     End Sub
 
     Public Sub DfileOutU(ByVal fxx As String)
@@ -162,6 +170,7 @@ Module OrdDiffCom
         Else
             e.HasMorePages = False
         End If
+        f0.Dispose()
     End Sub
 
     ''' <summary>

@@ -23,10 +23,17 @@ Public Class BMSolFMenu
 
 #Region "関数"
     ''' <summary>
-    ''' Fm must be set before AnalDat6 is created. Unlike MenuFile0, this path does not check
-    ''' KdataChange first.
+    ''' Fm must be set before AnalDat6 is created. As MenuFile0 does, this path asks first when
+    ''' KdataChange shows unsaved changes.
     ''' </summary>
     Private Sub UFileAOpen(ByVal i As Integer)
+        If KdataChange > 0 Then
+            If MsgBox(Fm + "ファイルが変更されていますが、保存なしでよいですか？", MsgBoxStyle.YesNo, "データ変更の警告") = MsgBoxResult.Yes Then
+                KdataChange = 0
+            Else
+                Exit Sub
+            End If
+        End If
         Fm = UFileA(i)
         InOut = 0
         Dim anaform As New AnalDat6

@@ -27,43 +27,51 @@ Module SolvFCom
 
         Dim fyy As System.IO.StreamReader
         fyy = New System.IO.StreamReader(fxx)
-        sline = fyy.ReadLine.Split(",")
-        If sline(1) <> "BMSolverF" Then
+        Try
+            ' A comma is added so that a first line with none, or an empty file, reads as a wrong file.
+            sline = (fyy.ReadLine & ",").Split(",")
+            If sline(1) <> "BMSolverF" Then
 
-            MsgBox("データファイルが違います！", , "データエラー") '表示
-            fyy.Close() ' ｃｌｏｓｅする
-            Exit Sub
+                MsgBox("データファイルが違います！", , "データエラー") '表示
+                fyy.Close() ' ｃｌｏｓｅする
+                Exit Sub
 
-        End If
+            End If
 
-        Title = fyy.ReadLine
+            Title = fyy.ReadLine
 
-        sline = fyy.ReadLine.Split(",")
-        N = sline(1)
-        sline = fyy.ReadLine.Split(",")
-        Mhalf = sline(1)
-        ' A full band of half width Mhalf has 2*Mhalf-1 columns, e.g. Mhalf=3 gives 5 with the
-        ' diagonal in column 3.
-        km = 2 * Mhalf - 1
-        ReDim Tk(N, km)
-        ReDim Tf(N)
-
-        fyy.ReadLine() '空読み
-        fyy.ReadLine() '空読み
-
-        For K = 1 To N
             sline = fyy.ReadLine.Split(",")
-            For I = 1 To km
+            N = sline(1)
+            sline = fyy.ReadLine.Split(",")
+            Mhalf = sline(1)
+            ' A full band of half width Mhalf has 2*Mhalf-1 columns, e.g. Mhalf=3 gives 5 with the
+            ' diagonal in column 3.
+            km = 2 * Mhalf - 1
+            ReDim Tk(N, km)
+            ReDim Tf(N)
 
-                ' Field 0 is the row number, so coefficients start at field 1 and the right side
-                ' follows them.
-                Tk(K, I) = sline(I)
+            fyy.ReadLine() '空読み
+            fyy.ReadLine() '空読み
 
-            Next I
-            Tf(K) = sline(km + 1)
-        Next K
+            For K = 1 To N
+                sline = fyy.ReadLine.Split(",")
+                For I = 1 To km
 
-        fyy.Close()
+                    ' Field 0 is the row number, so coefficients start at field 1 and the right side
+                    ' follows them.
+                    Tk(K, I) = sline(I)
+
+                Next I
+                Tf(K) = sline(km + 1)
+            Next K
+
+            fyy.Close()
+        Catch
+            ' A short or malformed file makes the reading fail; the reader is closed before
+            ' the error goes on to the caller.
+            fyy.Close()
+            Throw
+        End Try
 
     End Sub
     ''' <summary>
@@ -190,6 +198,7 @@ Module SolvFCom
         Else
             e.HasMorePages = False
         End If
+        pfnt.Dispose()
 
     End Sub
     ''' <summary>
