@@ -122,6 +122,11 @@ Public Class MenuJobs
         Assert.That(File.Exists(Path.Combine(Dir, "d.bak")), [Is].False)
         Item("MenuItem3").PerformClick()
         Assert.That(G("KdataBackup"), [Is].EqualTo(1))
+
+        ' The backup of a file in a folder that no one may write to is reported, and the file is
+        ' still read (this one belongs to no program).
+        Run(Sub() Item("MenuFile0").PerformClick(), "/proc/version")
+        Assert.That(Seen, [Is].EqualTo({"ファイルエラー|バックアップファイルを作成できません！", "データエラー|データファイルが違います！"}))
     End Sub
 
     <Test> Sub Job6_RecentFileOpensAndMovesToTheTop()

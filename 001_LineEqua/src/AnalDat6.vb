@@ -23,10 +23,16 @@ Public Class AnalDat6
         If KdataBackup > 0 Then
             FileName(Fm, fxb)
             fxb = fxb & ".bak"
-            If System.IO.File.Exists(fxb) Then
-                System.IO.File.Delete(fxb)
-            End If
-            System.IO.File.Copy(Fm, fxb)
+            ' A backup that can't be written, as in a folder the user may only read, is reported
+            ' and the file is still read.
+            Try
+                If System.IO.File.Exists(fxb) Then
+                    System.IO.File.Delete(fxb)
+                End If
+                System.IO.File.Copy(Fm, fxb)
+            Catch
+                MsgBox("バックアップファイルを作成できません！", , "ファイルエラー")
+            End Try
         End If
 
         Try

@@ -13,8 +13,14 @@ Public Class AnalDat6
         If KdataBackup > 0 Then
             Call FileName(Fm, kfile)
             kfile = kfile & ".bak"
-            If IO.File.Exists(kfile) = True Then IO.File.Delete(kfile)
-            IO.File.Copy(Fm, kfile)
+            ' A backup that can't be written, as in a folder the user may only read, is reported
+            ' and the file is still read.
+            Try
+                If IO.File.Exists(kfile) = True Then IO.File.Delete(kfile)
+                IO.File.Copy(Fm, kfile)
+            Catch
+                MsgBox("バックアップファイルを作成できません！", MsgBoxStyle.OkOnly, "ファイルエラー")
+            End Try
         End If
         Try
             Call DfileInputU(Fm)

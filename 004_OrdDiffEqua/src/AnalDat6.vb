@@ -11,12 +11,17 @@ Public Class AnalDat6
             FileName(Fm, fxb)
             fxb = fxb + ".bak"
             ' File.Copy without an overwrite flag throws if the target exists, so an old backup is
-            ' deleted first.
-            If System.IO.File.Exists(fxb) Then
-                System.IO.File.Delete(fxb)
-            End If
-            ' The copy is taken before reading, so the .bak holds the file as it was on disk.
-            System.IO.File.Copy(Fm, fxb)
+            ' deleted first. A backup that can't be written, as in a folder the user may only read,
+            ' is reported and the file is still read.
+            Try
+                If System.IO.File.Exists(fxb) Then
+                    System.IO.File.Delete(fxb)
+                End If
+                ' The copy is taken before reading, so the .bak holds the file as it was on disk.
+                System.IO.File.Copy(Fm, fxb)
+            Catch
+                MsgBox("バックアップファイルを作成できません！", , "ファイルエラー")
+            End Try
         End If
         Try
             DfileInputU(Fm)
