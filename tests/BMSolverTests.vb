@@ -72,6 +72,9 @@ Public Class BMSolverFTests
         Calc(f)
         Assert.That(Seen.Last(), Does.StartWith("計算確認|計算が終了しました。"))
         Assert.That(Rows(rep, "変数番号、   解").Select(Function(r) r(1)), [Is].EqualTo({1, 2, 3, 4, 5}).Within(0.0001))
+        ' A report in a folder that no one may write to is reported.
+        Calc(f, "/proc/band.rep")
+        Assert.That(Seen.Last(), [Is].EqualTo("オープンエラー|計算結果ファイルが開けません！"))
 
         Calc(Path.Combine(Dir, "none.dat"))
         Assert.That(Seen.Last(), [Is].EqualTo("オープンエラー|入力データファイルが開けません！"))
@@ -80,12 +83,13 @@ Public Class BMSolverFTests
         Assert.That(Seen.Last(), [Is].EqualTo("ファイルエラー|入力データファイルを読み込めません！"))
     End Sub
 
-    ''' <summary>計算の実行 after data was loaded: the Calc form proposes the report beside it, named after it.</summary>
-    Private Sub Calc(data As String)
+    ''' <summary>計算の実行 after data was loaded: the Calc form proposes the report beside it, named after it, and a given report replaces it.</summary>
+    Private Sub Calc(data As String, Optional report As String = Nothing)
         Fm = data
         Menu.MenuCal.PerformClick()
         Dim c = Open(Of SolvFCalc)()
         Assert.That(c.TextBox2.Text, [Is].EqualTo(Path.ChangeExtension(data, ".rep")))
+        If report IsNot Nothing Then c.TextBox2.Text = report
         Run(Sub() c.Button1.PerformClick())
     End Sub
 
@@ -126,6 +130,9 @@ Public Class BMSolverHTests
         Calc(f)
         Assert.That(Seen.Last(), Does.StartWith("計算確認|計算が終了しました。"))
         Assert.That(Rows(rep, "変数番号、   解").Select(Function(r) r(1)), [Is].EqualTo({1, 1, 1, 1, 1}).Within(0.0001))
+        ' A report in a folder that no one may write to is reported.
+        Calc(f, "/proc/half.rep")
+        Assert.That(Seen.Last(), [Is].EqualTo("オープンエラー|計算結果ファイルが開けません！"))
 
         Calc(Path.Combine(Dir, "none.dat"))
         Assert.That(Seen.Last(), [Is].EqualTo("オープンエラー|入力データファイルが開けません！"))
@@ -134,12 +141,13 @@ Public Class BMSolverHTests
         Assert.That(Seen.Last(), [Is].EqualTo("ファイルエラー|入力データファイルを読み込めません！"))
     End Sub
 
-    ''' <summary>計算の実行 after data was loaded: the Calc form proposes the report beside it, named after it.</summary>
-    Private Sub Calc(data As String)
+    ''' <summary>計算の実行 after data was loaded: the Calc form proposes the report beside it, named after it, and a given report replaces it.</summary>
+    Private Sub Calc(data As String, Optional report As String = Nothing)
         BMSolverH.SolvHCom.Fm = data
         Menu.MenuCal.PerformClick()
         Dim c = Open(Of BMSolverH.SolvHCalc)()
         Assert.That(c.TextBox2.Text, [Is].EqualTo(Path.ChangeExtension(data, ".rep")))
+        If report IsNot Nothing Then c.TextBox2.Text = report
         Run(Sub() c.Button1.PerformClick())
     End Sub
 

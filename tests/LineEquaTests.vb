@@ -68,6 +68,9 @@ Public Class LineEquaTests
         Assert.That(Seen.Last(), Does.StartWith("計算確認|計算が終了しました。"))
         Dim x = Rows(rep, "変数番号、   解")
         Assert.That(x.Select(Function(r) r(1)), [Is].EqualTo({5, 3, -2}).Within(0.0001))
+        ' A report in a folder that no one may write to is reported.
+        Calc(f, "/proc/eq.rep")
+        Assert.That(Seen.Last(), [Is].EqualTo("オープンエラー|計算結果ファイルが開けません！"))
 
         File.WriteAllText(f, File.ReadAllText(f).Replace("3,2,5,-1,27", "3,1,3,6,2"))
         File.Delete(rep)

@@ -76,6 +76,12 @@ Public Class OrdDiffTests
         Assert.That(steps.Last()(0), [Is].EqualTo(1).Within(0.00001))
         Assert.That(steps.Last()(2), [Is].EqualTo(Math.E).Within(0.0001))
         Assert.That(File.ReadAllText(rep), Does.Match("YMax＝ 2\.718\d*    （X＝ 1）"))
+        ' A report in a folder that no one may write to is reported.
+        Calc(f, "/proc/grow.rep")
+        c2 = Open(Of OrdDiffCal2)()
+        c2.TextBox1.Text = "0" : c2.TextBox2.Text = "1" : c2.TextBox3.Text = "10" : c2.TextBox4.Text = "1"
+        Run(Sub() c2.Button1.PerformClick())
+        Assert.That(Seen.Last(), [Is].EqualTo("オープンエラー|計算結果ファイルが開けません！"))
 
         Calc(Path.Combine(Dir, "none.dat"))
         Assert.That(Seen.Last(), [Is].EqualTo("オープンエラー|入力データファイルが開けません！"))
@@ -84,12 +90,13 @@ Public Class OrdDiffTests
         Assert.That(Seen.Last(), [Is].EqualTo("ファイルエラー|入力データファイルを読み込めません！"))
     End Sub
 
-    ''' <summary>計算の実行 after data was loaded: the Calc form proposes the report beside it, named after it.</summary>
-    Private Sub Calc(data As String)
+    ''' <summary>計算の実行 after data was loaded: the Calc form proposes the report beside it, named after it, and a given report replaces it.</summary>
+    Private Sub Calc(data As String, Optional report As String = Nothing)
         Fm = data
         Menu.MenuCal.PerformClick()
         Dim c = Open(Of OrdDiffCalc)()
         Assert.That(c.TextBox2.Text, [Is].EqualTo(Path.ChangeExtension(data, ".rep")))
+        If report IsNot Nothing Then c.TextBox2.Text = report
         Run(Sub() c.Button1.PerformClick())
     End Sub
 

@@ -51,6 +51,9 @@ Public Class PowerEquaTests
         Assert.That(Seen.Last(), Does.StartWith("計算確認|計算が終了しました。"))
         Dim roots = Rows(rep, "解番号、   解、   f(解)")
         Assert.That(roots.Select(Function(r) r(1)), [Is].EqualTo({1, 2, 3}).Within(0.001))
+        ' A report in a folder that no one may write to is reported.
+        Calc(f, "/proc/cubic.rep", "0.25", "4")
+        Assert.That(Seen.Last(), [Is].EqualTo("オープンエラー|計算結果ファイルが開けません！"))
 
         Calc(f, rep, "4", "5")
         Assert.That(Seen.Last(), Does.EndWith("X範囲内に解は見つかりませんでした。"))

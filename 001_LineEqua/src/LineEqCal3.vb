@@ -74,7 +74,15 @@ Public Class LineEqCal3
         ' message.
         If (Ir = 0) Then
             Dim Sw As StreamWriter
-            Sw = New StreamWriter(LineEquaCom.Fy)
+            ' A report that can't be written, as in a folder the user may only read, is reported
+            ' and the form closes.
+            Try
+                Sw = New StreamWriter(LineEquaCom.Fy)
+            Catch
+                MsgBox("計算結果ファイルが開けません！", , "オープンエラー")
+                Me.Close()
+                Exit Sub
+            End Try
             ResFile(Ff, Sw)
             LineEquaCom.TimCal(1, ST)
             As_name = "END   " & ST

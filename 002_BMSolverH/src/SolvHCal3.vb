@@ -74,7 +74,15 @@ Public Class SolvHCal3
         ' message.
         If (Ir = 0) Then
             Dim Sw As StreamWriter
-            Sw = New StreamWriter(SolvHCom.Fy)
+            ' A report that can't be written, as in a folder the user may only read, is reported
+            ' and the form closes.
+            Try
+                Sw = New StreamWriter(SolvHCom.Fy)
+            Catch
+                MsgBox("計算結果ファイルが開けません！", , "オープンエラー")
+                Me.Close()
+                Exit Sub
+            End Try
             ResFile(Ff, Sw)
             SolvHCom.TimCal(1, ST)
             As_name = "END   " & ST

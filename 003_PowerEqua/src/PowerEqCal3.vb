@@ -49,7 +49,15 @@ Public Class PowerEqCal3
         Label3.Text = ""
         Me.Refresh()
 
-        Sw = New StreamWriter(PowerEqCom.Fy)
+        ' A report that can't be written, as in a folder the user may only read, is reported and
+        ' the form closes before the calculation.
+        Try
+            Sw = New StreamWriter(PowerEqCom.Fy)
+        Catch
+            MsgBox("計算結果ファイルが開けません！", MsgBoxStyle.OkOnly, "オープンエラー")
+            Me.Close()
+            Exit Sub
+        End Try
         ResFile(Sw)
         Nroot = 0
         X = PowerEqCom.XL

@@ -104,7 +104,16 @@ Public Class OrdDiffCal3
         Refresh()
 
         fv = EquaValue(XL, Y0)
-        SwK = New System.IO.StreamWriter(Fy)
+        ' A report that can't be written, as in a folder the user may only read, is reported and
+        ' the form closes before the calculation.
+        Try
+            SwK = New System.IO.StreamWriter(Fy)
+        Catch
+            MsgBox("計算結果ファイルが開けません！", MsgBoxStyle.OkOnly, "オープンエラー")
+            g.Dispose() : f.Dispose() : sb.Dispose()
+            Close()
+            Exit Sub
+        End Try
         ResFile(fv, SwK)
 
         ' Both extremes start at the initial point, so X=XL is reported when Y never leaves Y0.

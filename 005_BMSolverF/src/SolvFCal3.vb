@@ -74,7 +74,15 @@ Public Class SolvFCal3
         ' message.
         If (Ir = 0) Then
             Dim Sw As StreamWriter
-            Sw = New StreamWriter(SolvFCom.Fy)
+            ' A report that can't be written, as in a folder the user may only read, is reported
+            ' and the form closes.
+            Try
+                Sw = New StreamWriter(SolvFCom.Fy)
+            Catch
+                MsgBox("計算結果ファイルが開けません！", , "オープンエラー")
+                Me.Close()
+                Exit Sub
+            End Try
             ResFile(Ff, Sw)
             SolvFCom.TimCal(1, ST)
             As_name = "END   " & ST
