@@ -112,6 +112,12 @@ Public Class MenuJobs
         Assert.That(File.ReadAllLines(f).Take(2), [Is].EqualTo(File.ReadAllLines(source).Take(2)))
         Assert.That(Seen.Last(), [Is].EqualTo("ファイル保存完了|データをファイルへ保存しました。"))
         Assert.That(G("KdataChange"), [Is].EqualTo(0))
+
+        ' A file in a folder that no one may write to is reported, and the data stays unsaved.
+        G("KdataChange") = 1
+        Run(Sub() Item("MenuFile2").PerformClick(), "/proc/s.dat")
+        Assert.That(Seen.Last(), [Is].EqualTo("オープンエラー|指定されたデータファイルが開けません！"))
+        Assert.That(G("KdataChange"), [Is].EqualTo(1))
     End Sub
 
     <Test> Sub Job5_BackupOptionTogglesIsWrittenAndDecidesTheBackup()

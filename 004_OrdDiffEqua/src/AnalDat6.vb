@@ -84,8 +84,16 @@ Public Class AnalDat6
                 ' A file that could not be read is not listed or kept as the last one used.
                 If KfileOK = 0 Then Exit Sub
             Else
-                DfileOutU(Fm)
-                KdataChange = 0
+                ' A file that can't be written, as in a folder the user may only read, is reported,
+                ' and the data stays unsaved and is not listed.
+                Try
+                    DfileOutU(Fm)
+                    KdataChange = 0
+                Catch
+                    MsgBox("指定されたデータファイルが開けません！", , "オープンエラー")
+                    Close()
+                    Exit Sub
+                End Try
             End If
             ' UFileA(1) is the newest entry; slot 0 stages the name for UFileAddA.
             If Fm <> UFileA(1) Then
