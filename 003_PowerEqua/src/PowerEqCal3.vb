@@ -54,7 +54,7 @@ Public Class PowerEqCal3
         Try
             Sw = New StreamWriter(PowerEqCom.Fy)
         Catch
-            MsgBox("計算結果ファイルが開けません！", MsgBoxStyle.OkOnly, "オープンエラー")
+            MsgBox("計算結果ファイルが開けません！", , "オープンエラー")
             Me.Close()
             Exit Sub
         End Try
