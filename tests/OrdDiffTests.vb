@@ -20,18 +20,18 @@ Public Class OrdDiffTests
     <Test> Sub Job3_BothCoefficientStagesAreSavedAndLoadBack()
         N = 0 : A = Nothing
         Menu.MenuFile1.PerformClick()
-        Dim d1 = Open(Of OrdDifDat1)()
+        Dim d1 = Open(Of OrdDiffDat1)()
         d1.TextBox1.Text = "grow"
         d1.TextBox2.Text = "1"
         d1.Button1.PerformClick()
-        Dim d2 = Open(Of OldDiffDat2)()
+        Dim d2 = Open(Of OrdDiffDat2)()
         Enter(d2.DataGrid1, 1, 1, "0.5")
         d2.Button1.PerformClick()
         Enter(d2.DataGrid1, 1, 1, "1")
         d2.Button1.PerformClick()
         Assert.That(KdataChange, [Is].EqualTo(1))
         Dim f = Path.Combine(Dir, "grow.dat")
-        Run(Sub() Open(Of OrdDifDat1)().Button3.PerformClick(), "Yes", f)
+        Run(Sub() Open(Of OrdDiffDat1)().Button3.PerformClick(), "Yes", f)
         Assert.That(KdataChange, [Is].EqualTo(0))
 
         N = 0 : A = Nothing : B = New Single(2) {}
@@ -42,10 +42,10 @@ Public Class OrdDiffTests
     <Test> Sub Dat2_PastesTwoLfRowsIntoTwoRows_UndoPutsTheOldValuesBack()
         N = 0 : A = Nothing : B = New Single(2) {}
         Menu.MenuFile1.PerformClick()
-        Dim d1 = Open(Of OrdDifDat1)()
+        Dim d1 = Open(Of OrdDiffDat1)()
         d1.TextBox2.Text = "2"
         d1.Button1.PerformClick()
-        Dim d2 = Open(Of OldDiffDat2)()
+        Dim d2 = Open(Of OrdDiffDat2)()
         Enter(d2.DataGrid1, 1, 2, "5")
         d2.DataGrid1.CurrentCell = d2.DataGrid1(1, 0)
         ' As a spreadsheet copies it, the block ends in a line break; the row below keeps its value.

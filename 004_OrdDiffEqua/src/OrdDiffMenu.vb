@@ -140,7 +140,7 @@ Public Class OrdDiffMenu
     End Sub
 
     Private Sub MenuFile1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuFile1.Click
-        Dim datform As New OrdDifDat1
+        Dim datform As New OrdDiffDat1
         datform.Show()
     End Sub
 

@@ -1,4 +1,4 @@
-Public Class OldDiffDat2
+Public Class OrdDiffDat2
     Private DataBuf(,) As String
     Private Inum As Integer
     Private Jnum As Integer
@@ -180,7 +180,7 @@ Public Class OldDiffDat2
             End Select
         End If
         ' Stage 0 is the X coefficients and stage 1 the XY and Y coefficients. Reaching 2 returns
-        ' to OrdDifDat1.
+        ' to OrdDiffDat1.
         Me.KStage = Me.KStage + 1
         If Me.KStage < 2 Then
             ' The undo buffer and the scroll row belong to the first stage's grid, so they are
@@ -189,7 +189,7 @@ Public Class OldDiffDat2
             Inum = 0
             BDatDisp()
         Else
-            Dim Frm As New OrdDifDat1
+            Dim Frm As New OrdDiffDat1
             Frm.Show()
             Me.Close()
         End If
@@ -197,7 +197,7 @@ Public Class OldDiffDat2
     End Sub
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
-        Dim Frm As New OrdDifDat1
+        Dim Frm As New OrdDiffDat1
         Frm.Show()
         Me.Close()
     End Sub

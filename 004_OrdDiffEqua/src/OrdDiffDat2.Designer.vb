@@ -1,5 +1,5 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
-Partial Class OldDiffDat2
+Partial Class OrdDiffDat2
     Inherits System.Windows.Forms.Form
 
     'フォームがコンポーネントの一覧をクリーンアップするために dispose をオーバーライドします。
@@ -139,7 +139,7 @@ Partial Class OldDiffDat2
         Me.Label3.TabIndex = 9
         Me.Label3.Text = "b0はXY項"
         '
-        'OldDiffDat2
+        'OrdDiffDat2
         '
         Me.AutoScaleBaseSize = New System.Drawing.Size(5, 12)
         Me.ClientSize = New System.Drawing.Size(423, 462)
@@ -152,7 +152,7 @@ Partial Class OldDiffDat2
         Me.Controls.Add(Me.Button1)
         Me.Controls.Add(Me.Label2)
         Me.Controls.Add(Me.Label1)
-        Me.Name = "OldDiffDat2"
+        Me.Name = "OrdDiffDat2"
         Me.Text = "OrdDiffDat2"
         CType(Me.DataGrid1, System.ComponentModel.ISupportInitialize).EndInit()
         Me.ResumeLayout(False)

@@ -1,4 +1,4 @@
-Public Class OrdDifDat1
+Public Class OrdDiffDat1
 	Inherits System.Windows.Forms.Form
 
 	Dim Nb As Integer
@@ -26,7 +26,7 @@ Public Class OrdDifDat1
 	End Sub
 	Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
 		Call SpecSet()
-		Dim Frm As New OldDiffDat2
+		Dim Frm As New OrdDiffDat2
 		Frm.Show()
 		Me.Close()
 	End Sub
@@ -47,7 +47,7 @@ Public Class OrdDifDat1
 
 	End Sub
 
-	Private Sub OrdDifDat1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+	Private Sub OrdDiffDat1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 		TextBox1.Text = OrdDiffCom.Title
 		TextBox2.Text = LTrim(Str(OrdDiffCom.N))
 		Nb = OrdDiffCom.N

@@ -1,5 +1,5 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
-Partial Class OrdDifDat1
+Partial Class OrdDiffDat1
 #Region "Windowsフォーム デザイナによって生成されたコード "
 
 	Public Sub New()
@@ -116,7 +116,7 @@ Partial Class OrdDifDat1
         Me.Button3.Text = "すべて確定"
         Me.Button3.UseVisualStyleBackColor = False
         '
-        'OrdDifDat1
+        'OrdDiffDat1
         '
         Me.AutoScaleBaseSize = New System.Drawing.Size(5, 12)
         Me.BackColor = System.Drawing.SystemColors.ControlLightLight
@@ -129,7 +129,7 @@ Partial Class OrdDifDat1
         Me.Controls.Add(Me.Label3)
         Me.Controls.Add(Me.Label2)
         Me.Controls.Add(Me.Label1)
-        Me.Name = "OrdDifDat1"
+        Me.Name = "OrdDiffDat1"
         Me.Text = "OrdDifDat1"
         Me.ResumeLayout(False)
         Me.PerformLayout()
