@@ -44,7 +44,7 @@ Public Class SolvHCal3
     Private Sub SolvHCal3_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim I As Integer
         Dim J As Integer
-        Dim As_name As String
+        Dim Msg As String
         Dim ST As String
         Dim Ir As Integer
         ' Index 0 is never used; rows and entries are numbered 1 to N, band columns from 1.
@@ -54,7 +54,7 @@ Public Class SolvHCal3
         Me.Show()
         ST = ""
         SolvHCom.TimCal(0, ST)
-        As_name = "計算開始   " & ST
+        Msg = "計算開始   " & ST
 
         Label1.Text = "計算実施中！"
         Label2.Text = "しばらくお待ちください。"
@@ -85,15 +85,15 @@ Public Class SolvHCal3
             End Try
             ResFile(Ff, Sw)
             SolvHCom.TimCal(1, ST)
-            As_name = "END   " & ST
-            Sw.WriteLine(As_name)
+            Msg = "END   " & ST
+            Sw.WriteLine(Msg)
             Sw.Close()
             Label1.Text = "計算終了！"
             Label2.Text = "計算結果をファイルへ出力しました。"
-            Label3.Text = As_name
-            As_name = "計算が終了しました。" & vbCrLf & SolvHCom.CalcRes
+            Label3.Text = Msg
+            Msg = "計算が終了しました。" & vbCrLf & SolvHCom.CalcRes
             Me.BringToFront()
-            MsgBox(As_name, , "計算確認")
+            MsgBox(Msg, , "計算確認")
         End If
         Me.Close()
 

@@ -228,13 +228,13 @@ Module SolvHCom
         'タイマー計算
         Dim timn0 As Date = Now()
         If ktim > 0 Then
-            Dim sday As Single, shor As Single, smin As Single
-            sday = DateDiff(DateInterval.Second, Timst, timn0)
-            shor = Int(sday / 3600)
-            sday = sday - shor * 3600
-            smin = Int(sday / 60)
-            sday = Int(sday - smin * 60)
-            timn = Str(shor) + "h" + Str(smin) + "min" + Str(sday) + "s"
+            Dim ssec As Single, shor As Single, smin As Single
+            ssec = DateDiff(DateInterval.Second, Timst, timn0)
+            shor = Int(ssec / 3600)
+            ssec = ssec - shor * 3600
+            smin = Int(ssec / 60)
+            ssec = Int(ssec - smin * 60)
+            timn = Str(shor) + "h" + Str(smin) + "min" + Str(ssec) + "s"
         Else
             Timst = timn0
         End If
@@ -268,18 +268,18 @@ Module SolvHCom
     ''' </summary>
     Public Sub UFileAddA()
         '使用データファイルの追加
-        Dim i, japa As Integer
-        japa = 0
+        Dim i, kf As Integer
+        kf = 0
         For i = 2 To 6
             If UFileA(i) = UFileA(0) Then
                 For j = i - 1 To 0 Step -1
                     UFileA(j + 1) = UFileA(j)
                 Next j
-                japa = 1
+                kf = 1
                 Exit For
             End If
         Next i
-        If japa = 0 Then
+        If kf = 0 Then
             For i = 5 To 0 Step -1
                 UFileA(i + 1) = UFileA(i)
             Next i
@@ -291,12 +291,12 @@ Module SolvHCom
         '使用データファイルの読込み Ａ群
         Dim fxo As String = DirOpen & "\BMSolHfileA.tmp"
         Try
-            Dim ioTxt As IO.StreamReader = New IO.StreamReader(fxo), japa As Integer
-            japa = 0
+            Dim ioTxt As IO.StreamReader = New IO.StreamReader(fxo), i As Integer
+            i = 0
             ' Filling starts at slot 1 because slot 0 is kept for the file being added.
             While ioTxt.Peek <> -1
-                japa = japa + 1
-                UFileA(japa) = ioTxt.ReadLine
+                i = i + 1
+                UFileA(i) = ioTxt.ReadLine
             End While
             ioTxt.Close()
         Catch

@@ -37,7 +37,7 @@ Public Class PowerEqCal3
     Private Sub PowerEqCal3_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim X, Xn, Xroot, Fl, Fr As Single
         Dim Kh, Nroot, Nfail As Integer
-        Dim As_name As String
+        Dim Msg As String
         Dim ST As String
         Dim Sw As StreamWriter
 
@@ -76,9 +76,9 @@ Public Class PowerEqCal3
                     ResFile1(Nroot, Xroot, Sw)
                 Else
                     Nfail = Nfail + 1
-                    As_name = "X＝" & Str$(X) & " ～" & Str$(Xn) & "  収束しません"
-                    Sw.WriteLine(As_name)
-                    PowerEqCom.CalcRes = PowerEqCom.CalcRes & vbCrLf & As_name
+                    Msg = "X＝" & Str$(X) & " ～" & Str$(Xn) & "  収束しません"
+                    Sw.WriteLine(Msg)
+                    PowerEqCom.CalcRes = PowerEqCom.CalcRes & vbCrLf & Msg
                 End If
             End If
             X = Xn
@@ -89,21 +89,21 @@ Public Class PowerEqCal3
             ResFile1(Nroot, PowerEqCom.XU, Sw)
         End If
         If Nroot + Nfail = 0 Then
-            As_name = "X範囲内に解は見つかりませんでした。"
-            Sw.WriteLine(As_name)
-            PowerEqCom.CalcRes = PowerEqCom.CalcRes & vbCrLf & As_name
+            Msg = "X範囲内に解は見つかりませんでした。"
+            Sw.WriteLine(Msg)
+            PowerEqCom.CalcRes = PowerEqCom.CalcRes & vbCrLf & Msg
         End If
         Sw.WriteLine("------------------------------------------------------------")
         PowerEqCom.TimCal(1, ST)
-        As_name = "END   " & ST
-        Sw.WriteLine(As_name)
+        Msg = "END   " & ST
+        Sw.WriteLine(Msg)
         Sw.Close()
         Label1.Text = "計算終了！"
         Label2.Text = "計算結果をファイルへ出力しました。"
-        Label3.Text = As_name
-        As_name = "計算が終了しました。" & vbCrLf & PowerEqCom.CalcRes
+        Label3.Text = Msg
+        Msg = "計算が終了しました。" & vbCrLf & PowerEqCom.CalcRes
         Me.BringToFront()
-        MsgBox(As_name, , "計算確認")
+        MsgBox(Msg, , "計算確認")
         Me.Close()
 
     End Sub

@@ -104,13 +104,13 @@ Module PowerEqCom
     End Sub
     '-----------------------------------
     Public Sub OptFileIn()
-        Dim Fm As String
+        Dim Fnm As String
         Dim OReader As IO.StreamReader
         '=======================================
-        Fm = DirOpen & "\PowerEqMenu.tmp"
+        Fnm = DirOpen & "\PowerEqMenu.tmp"
         ' A missing or unreadable options file leaves KdataBackup unchanged.
         Try
-            OReader = New IO.StreamReader(Fm)
+            OReader = New IO.StreamReader(Fnm)
             KdataBackup = Val(OReader.ReadLine())
             OReader.Close()
         Catch
@@ -118,10 +118,10 @@ Module PowerEqCom
     End Sub
     '-----------------------------------
     Public Sub OptFileOut()
-        Dim Fm As String
+        Dim Fnm As String
         '=======================================
-        Fm = DirOpen & "\PowerEqMenu.tmp"
-        Dim OWriter As New IO.StreamWriter(Fm)
+        Fnm = DirOpen & "\PowerEqMenu.tmp"
+        Dim OWriter As New IO.StreamWriter(Fnm)
         OWriter.WriteLine(KdataBackup)
         OWriter.Close()
     End Sub
@@ -169,12 +169,12 @@ Module PowerEqCom
         Kk = 0
         kh = -1
         While (1)
-            Fleft = Equavalue(xleft)
-            Fright = Equavalue(xright)
+            Fleft = EquaValue(xleft)
+            Fright = EquaValue(xright)
             ' Chord crossing point; for x^2-2 on [1,2]: (1*2 - 2*(-1)) / (2 - (-1)) = 1.333.
             xanswer = (xleft * Fright - xright * Fleft) / (Fright - Fleft)
             ' Replacing the endpoint whose value has the same sign keeps the root bracketed.
-            If Equavalue(xanswer) * Fright > 0 Then
+            If EquaValue(xanswer) * Fright > 0 Then
                 xright = xanswer
             Else
                 xleft = xanswer
@@ -196,16 +196,16 @@ Module PowerEqCom
     '-----------------------------------
     Public Sub TimCal(ByVal ktim As Integer, ByRef timn As String)
         Dim TimT As DateTime
-        Dim Hours, Minuts, Times As Single
+        Dim Hours, Minutes, Seconds As Single
         '==========================================
         TimT = Now
         If ktim > 0 Then
-            Times = DateDiff(DateInterval.Second, Timst, TimT)
-            Hours = Int(Times / 3600)
-            Times = Times - Hours * 3600
-            Minuts = Int(Times / 60)
-            Times = Int(Times - Minuts * 60)
-            timn = Str(Hours) + "h" + Str(Minuts) + "min" + Str(Times) + "s"
+            Seconds = DateDiff(DateInterval.Second, Timst, TimT)
+            Hours = Int(Seconds / 3600)
+            Seconds = Seconds - Hours * 3600
+            Minutes = Int(Seconds / 60)
+            Seconds = Int(Seconds - Minutes * 60)
+            timn = Str(Hours) + "h" + Str(Minutes) + "min" + Str(Seconds) + "s"
         Else
             Timst = TimT
         End If

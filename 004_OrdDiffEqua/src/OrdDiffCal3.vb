@@ -14,7 +14,7 @@ Public Class OrdDiffCal3
         Dim ccom As String
 
         sw.WriteLine("＜＜常微分方程式計算の結果＞＞")
-        sw.WriteLine(TITLE)
+        sw.WriteLine(Title)
         c = "［入力データファイル］," + Fm
         sw.WriteLine(c)
         c = "X範囲の最小値," + Str(XL)
@@ -29,13 +29,13 @@ Public Class OrdDiffCal3
         sw.WriteLine(ccom)
         c = "＜常微分方程式の解＞"
         sw.WriteLine(c)
-        Calcres = c
+        CalcRes = c
         c = "X、   f(X)、    Y"
         sw.WriteLine(c)
-        Calcres = Calcres + vbCrLf + c
+        CalcRes = CalcRes + vbCrLf + c
         c = Str(XL) + ",   " + Str(fv) + ",   " + Str(Y0)
         sw.WriteLine(c)
-        Calcres = Calcres + vbCrLf + c
+        CalcRes = CalcRes + vbCrLf + c
 
     End Sub
     Private Sub ResFile1(ByVal i As Integer, ByVal Xb As Single, ByVal fv As Single, ByVal yb As Single, ByVal sw As System.IO.StreamWriter)
@@ -45,7 +45,7 @@ Public Class OrdDiffCal3
         sw.WriteLine(c)
         ' Only the first 10 steps go into the message box text. The file gets every step.
         If (i < 11) Then
-            Calcres = Calcres + vbCrLf + c
+            CalcRes = CalcRes + vbCrLf + c
         End If
     End Sub
     Private Sub ResFile2(ByVal sw As System.IO.StreamWriter)
@@ -53,12 +53,12 @@ Public Class OrdDiffCal3
         Dim ccom As String
         Dim i As Integer
 
-        Calcres = Calcres + vbCrLf + "以下省略"
+        CalcRes = CalcRes + vbCrLf + "以下省略"
         ccom = "------------------------------------------------------------"
         sw.WriteLine(ccom)
         c = "＜最小・最大データ＞"
         sw.WriteLine(c)
-        Calcres = Calcres + vbCrLf + c
+        CalcRes = CalcRes + vbCrLf + c
         For i = 1 To 2
             Select Case i
                 Case 1
@@ -69,7 +69,7 @@ Public Class OrdDiffCal3
             c = c + Str(Ystat(i))
             c = c + "    （X＝" + Str(Xvalue(i)) + "）"
             sw.WriteLine(c)
-            Calcres = Calcres + vbCrLf + c
+            CalcRes = CalcRes + vbCrLf + c
         Next i
         sw.WriteLine(ccom)
     End Sub
@@ -86,7 +86,7 @@ Public Class OrdDiffCal3
         Dim sb As System.Drawing.Brush
         Dim fv As Single
         Dim TimCh As String
-        Dim UniTmp As String
+        Dim Msg As String
 
         g = PictureBox1.CreateGraphics
         f = New System.Drawing.Font("ＭＳ ゴシック", 9)
@@ -97,7 +97,7 @@ Public Class OrdDiffCal3
 
         TimCh = ""
         TimCal(0, TimCh)
-        UniTmp = "計算開始   " + TimCh
+        Msg = "計算開始   " + TimCh
         Label1.Text = "計算実施中！"
         Label2.Text = "しばらくお待ちください。"
         Label3.Text = ""
@@ -145,11 +145,11 @@ Public Class OrdDiffCal3
             End If
             If (i > 0) Then
                 If (i Mod istp = 0) Then
-                    UniTmp = "ステップ数" + Str(i) + "  "
+                    Msg = "ステップ数" + Str(i) + "  "
                     TimCal(1, TimCh)
-                    UniTmp = UniTmp + TimCh
+                    Msg = Msg + TimCh
                     g.Clear(Drawing.Color.White)
-                    g.DrawString(UniTmp, f, sb, 1, 1)
+                    g.DrawString(Msg, f, sb, 1, 1)
                     ' With the default maximum of 100, step 37 of 100 sets the bar to 37.
                     cps = 1 * i / Ndiv
                     ProgressBar1.Value = CInt(100 * cps)
@@ -169,9 +169,9 @@ Public Class OrdDiffCal3
         Label3.Text = TimCh
         BringToFront()
         Label2.Text = "計算結果をファイルへ出力しました。"
-        UniTmp = "計算が終了しました。"
-        UniTmp = UniTmp + vbCrLf + Calcres
-        MsgBox(UniTmp, MsgBoxStyle.OkOnly, "計算確認")
+        Msg = "計算が終了しました。"
+        Msg = Msg + vbCrLf + CalcRes
+        MsgBox(Msg, MsgBoxStyle.OkOnly, "計算確認")
         Close()
 
     End Sub

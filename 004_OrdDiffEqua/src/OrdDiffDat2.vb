@@ -93,10 +93,10 @@ Public Class OrdDiffDat2
 
     Private Sub PasteTreat()
         Dim ColNum As Integer, DatIx As Integer, DatMax As Integer
-        Dim Lang As Integer, Iy As Integer, Ix As Integer
+        Dim FieldNum As Integer, Iy As Integer, Ix As Integer
         Dim Ia As Integer, Ja As Integer, Rowx As Integer, Coly As Integer
         Dim Base() As String, R() As String
-        Dim CRLF() As Char = New Char(0) {ControlChars.Lf}
+        Dim RowDelim() As Char = New Char(0) {ControlChars.Lf}
         Dim Delim() As Char = New Char() {ControlChars.Tab, ","c}
 
         If Clipboard.GetDataObject.GetDataPresent(DataFormats.Text) = False Then
@@ -105,7 +105,7 @@ Public Class OrdDiffDat2
         Else
             ' Carriage returns are dropped and the text is split on line feeds, so both CR LF and
             ' bare LF line endings give one element per pasted row.
-            Base = Clipboard.GetText.Replace(ControlChars.Cr, "").Split(CRLF)
+            Base = Clipboard.GetText.Replace(ControlChars.Cr, "").Split(RowDelim)
             '行数を得る
             Iy = Base.Length
             ' A block copied from a spreadsheet ends in a line break, which leaves one empty last
@@ -144,8 +144,8 @@ Public Class OrdDiffDat2
                 ' Pasted rows past the last coefficient are dropped.
                 If DatIx > DatMax Then Exit For
                 R = Base(Ix).Split(Delim)
-                Lang = R.Length
-                For Ja = 0 To Lang - 1
+                FieldNum = R.Length
+                For Ja = 0 To FieldNum - 1
                     ' Pasted field Ja lands in grid column ColNum + Ja, and only column 1 (the
                     ' value column) is written. Example: with the cursor in the name column,
                     ' "a1<Tab>2.5" stores 2.5 for that row.

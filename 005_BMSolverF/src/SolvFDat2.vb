@@ -144,22 +144,22 @@ Public Class SolvFDat2
     Private Sub PasteTreat()
         '**貼り付けボタン**
         Dim RRnum, JJnum, Jstart, Jfin, RowPos, ColPos As Integer
-        Dim RowTop, ColTop, RRstart, RRfin, CCnum As Integer
+        Dim RowTop, ColTop, RRlast, RRfin, CCnum As Integer
 
         '貼り付け対象のデータの読み取り
         Dim delm1() As Char = {vbLf}
         Dim delm2() As Char = {vbTab, ","}
         Dim data1 As IDataObject
-        Dim LOKAL1() As String
-        Dim LOKAL2() As String
+        Dim Records() As String
+        Dim Fields() As String
         data1 = Clipboard.GetDataObject()
         If data1.GetDataPresent(DataFormats.Text) Then
             ' Removing CR makes CRLF line ends split on LF alone. Each element is one pasted row.
-            LOKAL1 = Clipboard.GetText().Replace(vbCr, "").Split(delm1)
-            RRfin = LOKAL1.Length
+            Records = Clipboard.GetText().Replace(vbCr, "").Split(delm1)
+            RRfin = Records.Length
             ' A block copied from a spreadsheet ends in a line break, which leaves one empty last
             ' element.
-            If LOKAL1(RRfin - 1) = "" Then RRfin = RRfin - 1
+            If Records(RRfin - 1) = "" Then RRfin = RRfin - 1
 
             ColTop = DataGrid1.CurrentCell.ColumnIndex
             RowTop = DataGrid1.CurrentCell.RowIndex
@@ -171,22 +171,22 @@ Public Class SolvFDat2
             AmatDatStore()
 
             '貼り付け対象較差の一時確保
-            RRstart = N - 1
+            RRlast = N - 1
             JJnum = N + 1
             ' The buffer is indexed (grid column, grid row). Each paste overwrites it, so undo
             ' only goes back to the state before the last paste.
-            ReDim DataBuf(JJnum, RRstart)
-            For RRnum = 0 To RRstart
+            ReDim DataBuf(JJnum, RRlast)
+            For RRnum = 0 To RRlast
                 For CCnum = 1 To JJnum
                     DataBuf(CCnum, RRnum) = DataGrid1.Item(CCnum, RRnum).Value
                 Next CCnum
             Next RRnum
 
-            '貼り付け対象 LOKAL !!
+            '貼り付け対象
             For RRnum = 0 To RRfin - 1
                 RowPos = RowTop + RRnum
                 ' Pasted rows below the last equation are dropped.
-                If RowPos > RRstart Then
+                If RowPos > RRlast Then
                     Exit For
                 End If
 
@@ -201,10 +201,10 @@ Public Class SolvFDat2
                 End If
 
                 'テキスト分割
-                LOKAL2 = LOKAL1(RRnum).Split(delm2)
+                Fields = Records(RRnum).Split(delm2)
 
                 'データグリッドデータコピー 
-                For CCnum = 0 To LOKAL2.Length - 1
+                For CCnum = 0 To Fields.Length - 1
                     ColPos = ColTop + CCnum
                     ' Pasted values outside the band, or in the row-number column, are ignored.
                     ' Grid column N+1 goes to the right-hand side.
@@ -212,9 +212,9 @@ Public Class SolvFDat2
                         ' Grid column j of equation r is kept at Tk(r, j - r + Mhalf), so the
                         ' diagonal sits at index Mhalf. With Mhalf = 3 and r = 5, columns 3 to 7
                         ' go to Tk(5, 1) to Tk(5, 5).
-                        Tk(JJnum, ColPos - JJnum + Mhalf) = Val(LOKAL2(CCnum))
+                        Tk(JJnum, ColPos - JJnum + Mhalf) = Val(Fields(CCnum))
                     ElseIf ColPos = N + 1 Then
-                        Tf(JJnum) = Val(LOKAL2(CCnum))
+                        Tf(JJnum) = Val(Fields(CCnum))
                     End If
                 Next CCnum
 
@@ -238,15 +238,15 @@ Public Class SolvFDat2
         End If
 
         '次の画面へ
-        Dim fm As New SolvFDat1
-        fm.Show()
+        Dim Frm As New SolvFDat1
+        Frm.Show()
         Me.Close()
     End Sub
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
         '戻る
-        Dim fm As New SolvFDat1
-        fm.Show()
+        Dim Frm As New SolvFDat1
+        Frm.Show()
         Me.Close()
     End Sub
 
