@@ -64,7 +64,7 @@ Module SolvHCom
 
     Public Sub DfileOutU(ByVal fxx As String)
         'データファイルへ出力
-        Dim kNum, m, k As Integer, strn As String
+        Dim m, k As Integer, strn As String
         Dim ioTxt As IO.StreamWriter = New IO.StreamWriter(fxx)
         strn = "プログラム名,BMSolverH"
         ioTxt.WriteLine(strn)

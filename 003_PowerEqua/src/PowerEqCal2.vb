@@ -1,5 +1,4 @@
 Public Class PowerEqCal2
-    Dim Fx As String
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         ' Val reads only the leading number and gives 0 for blank or non-numeric text. The values
         ' are stored before any check, so rejected input stays in PowerEqCom.

@@ -168,7 +168,7 @@ Module PowerEqCom
         Kmax = 100
         Kk = 0
         kh = -1
-        While (1)
+        While True
             Fleft = EquaValue(xleft)
             Fright = EquaValue(xright)
             ' Chord crossing point; for x^2-2 on [1,2]: (1*2 - 2*(-1)) / (2 - (-1)) = 1.333.
@@ -259,7 +259,6 @@ Module PowerEqCom
     Public Sub UseFileAIn()
         Dim FIn As String
         Dim FxReader As IO.StreamReader
-        Dim Line As String
         Dim Ix As Integer
         '================================
         FIn = DirOpen & "\PowerEquaFileA.tmp"

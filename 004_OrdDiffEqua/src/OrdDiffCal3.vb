@@ -151,7 +151,7 @@ Public Class OrdDiffCal3
                     g.Clear(Drawing.Color.White)
                     g.DrawString(Msg, f, sb, 1, 1)
                     ' With the default maximum of 100, step 37 of 100 sets the bar to 37.
-                    cps = 1 * i / Ndiv
+                    cps = i / Ndiv
                     ProgressBar1.Value = CInt(100 * cps)
                     ' Lets the bar and picture repaint, since Load holds the message loop.
                     System.Windows.Forms.Application.DoEvents()

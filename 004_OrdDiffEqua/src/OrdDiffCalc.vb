@@ -4,7 +4,6 @@ Public Class OrdDiffCalc
 	Inherits System.Windows.Forms.Form
 	
 	Private Sub Button1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Button1.Click
-		Dim Fm1 As Integer
 		
 		' Paths are taken from the text boxes, so typed edits override the dialog choices.
 		Fm = TextBox1.Text
@@ -19,7 +18,6 @@ Public Class OrdDiffCalc
 		Try 
 			Call DfileInputU(Fm)
         Catch e As Exception
-            FileClose(Fm1)
             MsgBox("入力データファイルを読み込めません！", MsgBoxStyle.OkOnly, "ファイルエラー")
             Exit Sub
         End Try

@@ -8,12 +8,10 @@ Public Class OrdDiffDat2
 
     Private Sub ADatDisp()
         Dim DTbl As New DataTable()
-        Dim Z2 As String
         Dim Ix As Integer
 
         Label1.Text = "常微分方程式データの入力"
-        Z2 = "Xベキ乗の各係数値を入力してください。"
-        Label2.Text = Z2
+        Label2.Text = "Xベキ乗の各係数値を入力してください。"
         Label3.Visible = False
         ' One row per coefficient a0 to aN, giving N + 1 rows.
         DTbl.MinimumCapacity = N + 1
@@ -44,12 +42,10 @@ Public Class OrdDiffDat2
 
     Private Sub BDatDisp()
         Dim DTbl As New DataTable()
-        Dim Z2 As String
         Dim Ix As Integer
 
         Label1.Text = "常微分方程式データの入力"
-        Z2 = "XY項とYベキ乗の各係数値を入力してください。"
-        Label2.Text = Z2
+        Label2.Text = "XY項とYベキ乗の各係数値を入力してください。"
         Label3.Visible = True
         DTbl.MinimumCapacity = 3
         DTbl.Columns.Add("係数名", GetType(String))

@@ -78,7 +78,6 @@ Module SolvFCom
     ''' Writes the same layout that DfileInputU reads back.
     ''' </summary>
     Public Sub DfileOutU(ByVal fxx As String) 'データファイル出力
-        Dim ftx1 As String 'データファイル出力設定ファイル
         Dim sline As String
         Dim I, J As Integer
 
@@ -105,8 +104,7 @@ Module SolvFCom
         Next I
 
         fyy.Close()
-        ftx1 = "データをファイルへ保存しました。"
-        MsgBox(ftx1, , "ファイル保存完了")
+        MsgBox("データをファイルへ保存しました。", , "ファイル保存完了")
 
     End Sub
     Public Sub FileName(ByRef fxx As String, ByRef fxb As String)
@@ -156,7 +154,7 @@ Module SolvFCom
         Dim pfnt As New System.Drawing.Font( _
         "ＭＳ ゴシック", 10)        'フォントの設定
         Dim Maxrows As Integer
-        Dim Px, Py As Single
+        Dim Py As Single
         Dim kfin As Integer
         Dim xLeft, xTop As Single
         Dim stx As String
