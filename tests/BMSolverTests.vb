@@ -1,6 +1,6 @@
 Imports BMSolverF
 
-''' <summary>BMSolverF's own jobs (JOBS.md 3 and 7) from its menu, and the rules they rest on.</summary>
+''' <summary>BMSolverF's own jobs (data entry and calculation) from its menu, and the rules they rest on.</summary>
 Public Class BMSolverFTests
     Private Menu As BMSolFMenu
     Private Dir As String
@@ -19,7 +19,7 @@ Public Class BMSolverFTests
         Directory.Delete(Dir, True)
     End Sub
 
-    <Test> Sub Job3_BandEnteredInTheGridIsStoredByDiagonal_SavedAndLoadsBack()
+    <Test> Sub DataEntry_BandEnteredInTheGridIsStoredByDiagonal_SavedAndLoadsBack()
         N = 0 : Mhalf = 0 : Tk = Nothing
         Menu.MenuFile1.PerformClick()
         Dim d1 = Open(Of SolvFDat1)()
@@ -66,7 +66,7 @@ Public Class BMSolverFTests
         Assert.That({Tk(1, 3), Tk(1, 4), Tk(2, 2), Tk(2, 3), Tk(3, 1)}, [Is].EqualTo({0, 0, 0, 0, 7}))
     End Sub
 
-    <Test> Sub Job7_SolvesAndReports_BadFilesAreReported()
+    <Test> Sub Calc_SolvesAndReports_BadFilesAreReported()
         Dim f = Path.Combine(Dir, "band.dat"), rep = Path.Combine(Dir, "band.rep")
         File.WriteAllText(f, "プログラム名,BMSolverF|t|n,5|m,2|h|h|".Replace("|", vbLf) & Rows5.Replace("|", vbLf))
         Calc(f)
@@ -107,7 +107,7 @@ Public Class BMSolverFTests
     End Sub
 End Class
 
-''' <summary>BMSolverH's own job (JOBS.md 7) from its menu, and the solver it rests on.</summary>
+''' <summary>BMSolverH's own job (calculation) from its menu, and the solver it rests on.</summary>
 Public Class BMSolverHTests
     Private Menu As BMSolverH.BMSolHMenu
     Private Dir As String
@@ -124,7 +124,7 @@ Public Class BMSolverHTests
         Directory.Delete(Dir, True)
     End Sub
 
-    <Test> Sub Job7_SolvesAndReports_BadFilesAreReported()
+    <Test> Sub Calc_SolvesAndReports_BadFilesAreReported()
         Dim f = Path.Combine(Dir, "half.dat"), rep = Path.Combine(Dir, "half.rep")
         File.WriteAllText(f, "プログラム名,BMSolverH|t|n,5|m,2|h|h|1,2,-1,1|2,2,-1,0|3,2,-1,0|4,2,-1,0|5,2,0,1".Replace("|", vbLf))
         Calc(f)

@@ -1,6 +1,6 @@
 Imports LineEqua
 
-''' <summary>LineEqua's own jobs (JOBS.md 3 and 7) from its menu, and the rules they rest on.</summary>
+''' <summary>LineEqua's own jobs (data entry and calculation) from its menu, and the rules they rest on.</summary>
 Public Class LineEquaTests
     Private Menu As LineEqMenu
     Private Dir As String
@@ -17,7 +17,7 @@ Public Class LineEquaTests
         Directory.Delete(Dir, True)
     End Sub
 
-    <Test> Sub Job3_EnteredDataIsSavedAndLoadsBack()
+    <Test> Sub DataEntry_EnteredDataIsSavedAndLoadsBack()
         Menu.MenuFile1.PerformClick()
         Dim d1 = Open(Of LineEqDat1)()
         d1.TextBox1.Text = "three"
@@ -60,7 +60,7 @@ Public Class LineEquaTests
         Assert.That({Tk(1, 1), Tf(1), Tk(2, 1), Tf(2), Tk(3, 1)}, [Is].EqualTo({0, 0, 0, 0, 31}))
     End Sub
 
-    <Test> Sub Job7_CalcSolvesAndReports_SingularSystemAndBadFilesAreReported()
+    <Test> Sub Calc_SolvesAndReports_SingularSystemAndBadFilesAreReported()
         Dim f = Path.Combine(Dir, "eq.dat"), rep = Path.Combine(Dir, "eq.rep")
         File.WriteAllText(f, "プログラム名,LineEqua" & vbLf & "t" & vbLf & "変数の数,3" & vbLf & "h" & vbLf & "h" & vbLf &
                           "1,0,2,5,-4" & vbLf & "2,1,1,1,6" & vbLf & "3,2,5,-1,27" & vbLf)

@@ -1,9 +1,8 @@
 Imports System.Reflection
 
 ''' <summary>
-''' The jobs every program's menu shares (JOBS.md 1, 2, 4, 5, 6, 8, 9 and 10), run from that menu
-''' on a data file of that program. The sample is the data file after its "プログラム名," with |
-''' for line ends, and its title line is T.
+''' The jobs every program's menu shares, run from that menu on a data file of that program. The
+''' sample is the data file after its "プログラム名," with | for line ends, and its title line is T.
 ''' </summary>
 <TestFixture(GetType(LineEqua.LineEqMenu), GetType(LineEqua.LineEquaCom), "LineEquaFileA", "LineEqua|T|n,2|h|h|1,2,1,5|2,1,3,10")>
 <TestFixture(GetType(BMSolverH.BMSolHMenu), GetType(BMSolverH.SolvHCom), "BMSolHfileA", "BMSolverH|T|n,2|m,2|h|h|1,2,-1,1|2,2,0,1")>
@@ -56,7 +55,7 @@ Public Class MenuJobs
         Directory.Delete(Dir, True)
     End Sub
 
-    <Test> Sub Job1_StartRestoresBackupOptionAndRecentFiles()
+    <Test> Sub Start_RestoresBackupOptionAndRecentFiles()
         Dim home = Application.StartupPath
         Dim opt = Path.Combine(home, MenuType.Name & ".tmp"), recent = Path.Combine(home, FileA & ".tmp")
         File.WriteAllText(opt, "0" & vbCrLf)
@@ -73,7 +72,7 @@ Public Class MenuJobs
         End Try
     End Sub
 
-    <Test> Sub Job2_LoadReadsBacksUpAndListsTheFile_RefusesAnotherProgramsFile()
+    <Test> Sub Load_ReadsBacksUpAndListsTheFile_RefusesAnotherProgramsFile()
         Dim f = DataFile("d.dat", "Loaded")
         Run(Sub() Item("MenuFile0").PerformClick(), f)
         Assert.That(G("Title"), [Is].EqualTo("Loaded"))
@@ -103,7 +102,7 @@ Public Class MenuJobs
         Assert.That(CType(G("UFileA"), String())(1), [Is].EqualTo(empty))
     End Sub
 
-    <Test> Sub Job4_SaveWritesTheDataFile()
+    <Test> Sub Save_WritesTheDataFile()
         Dim source = DataFile("in.dat", "Saved")
         Com.GetMethod("DfileInputU").Invoke(Nothing, {source})
         G("KdataChange") = 1
@@ -120,7 +119,7 @@ Public Class MenuJobs
         Assert.That(G("KdataChange"), [Is].EqualTo(1))
     End Sub
 
-    <Test> Sub Job5_BackupOptionTogglesIsWrittenAndDecidesTheBackup()
+    <Test> Sub BackupOption_TogglesIsWrittenAndDecidesTheBackup()
         Item("MenuItem3").PerformClick()
         Assert.That(Item("MenuItem3").Checked, [Is].False)
         Assert.That(File.ReadAllText(Path.Combine(Dir, MenuType.Name & ".tmp")).Trim(), [Is].EqualTo("0"))
@@ -135,7 +134,7 @@ Public Class MenuJobs
         Assert.That(Seen, [Is].EqualTo({"ファイルエラー|バックアップファイルを作成できません！", "データエラー|データファイルが違います！"}))
     End Sub
 
-    <Test> Sub Job6_RecentFileOpensAndMovesToTheTop()
+    <Test> Sub RecentFile_OpensAndMovesToTheTop()
         Dim a = DataFile("a.dat", "A"), b = DataFile("b.dat", "B")
         Run(Sub() Item("MenuFile0").PerformClick(), b)
         Run(Sub() Item("MenuFile0").PerformClick(), a)
@@ -150,13 +149,13 @@ Public Class MenuJobs
         Assert.That(CType(G("UFileA"), String()).Skip(1).Take(2), [Is].EqualTo({b, a}))
     End Sub
 
-    <Test> Sub Job8_ResultShownAgain()
+    <Test> Sub Result_ShownAgain()
         G("CalcRes") = "x = 1"
         Run(Sub() Item("MenuCalDisp").PerformClick())
         Assert.That(Seen.Last(), [Is].EqualTo("計算確認|計算結果の再表示" & vbCrLf & "x = 1"))
     End Sub
 
-    <Test> Sub Job9_PrintSendsEveryReportLine_MissingReportIsReported()
+    <Test> Sub Print_SendsEveryReportLine_MissingReportIsReported()
         Dim rep = Path.Combine(Dir, "r.rep")
         File.WriteAllLines(rep, Enumerable.Range(1, 150).Select(Function(i) "line" & i))
         G("Fy") = rep
@@ -189,7 +188,7 @@ Public Class MenuJobs
         End Using
     End Sub
 
-    <Test> Sub Job10_EndAsksFirstWhenDataChanged()
+    <Test> Sub End_AsksFirstWhenDataChanged()
         G("KdataChange") = 1
         Run(Sub() Item("menuEnd").PerformClick(), "No")
         Assert.That(Seen.Last(), Does.EndWith("ファイルが変更されていますが、保存なしでよいですか？"))

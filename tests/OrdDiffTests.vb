@@ -1,6 +1,6 @@
 Imports OrdDiffEqua
 
-''' <summary>OrdDiffEqua's own jobs (JOBS.md 3 and 7) from its menu, and the rules they rest on.</summary>
+''' <summary>OrdDiffEqua's own jobs (data entry and calculation) from its menu, and the rules they rest on.</summary>
 Public Class OrdDiffTests
     Private Menu As OrdDiffMenu
     Private Dir As String
@@ -17,7 +17,7 @@ Public Class OrdDiffTests
         Directory.Delete(Dir, True)
     End Sub
 
-    <Test> Sub Job3_BothCoefficientStagesAreSavedAndLoadBack()
+    <Test> Sub DataEntry_BothCoefficientStagesAreSavedAndLoadBack()
         N = 0 : A = Nothing
         Menu.MenuFile1.PerformClick()
         Dim d1 = Open(Of OrdDiffDat1)()
@@ -62,7 +62,7 @@ Public Class OrdDiffTests
         Assert.That(B, [Is].EqualTo({0, 0, 0}))
     End Sub
 
-    <Test> Sub Job7_IntegratesAndReports_BadFilesAreReported()
+    <Test> Sub Calc_IntegratesAndReports_BadFilesAreReported()
         Dim f = Path.Combine(Dir, "grow.dat"), rep = Path.Combine(Dir, "grow.rep")
         File.WriteAllText(f, "プログラム名,OrdDiffEqua" & vbLf & "t" & vbLf & "次数,0" & vbLf & "h" & vbLf & "h" & vbLf &
                           "a0,0" & vbLf & "b0,0" & vbLf & "b1,1" & vbLf & "b2,0" & vbLf)

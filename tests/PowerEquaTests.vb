@@ -1,6 +1,6 @@
 Imports PowerEqua
 
-''' <summary>PowerEqua's own jobs (JOBS.md 3 and 7) from its menu, and the rules they rest on.</summary>
+''' <summary>PowerEqua's own jobs (data entry and calculation) from its menu, and the rules they rest on.</summary>
 Public Class PowerEquaTests
     Private Menu As PowerEqMenu
     Private Dir As String
@@ -17,7 +17,7 @@ Public Class PowerEquaTests
         Directory.Delete(Dir, True)
     End Sub
 
-    <Test> Sub Job3_CoefficientsKeptWhenTheDegreeGrows_SavedAndLoadBack()
+    <Test> Sub DataEntry_CoefficientsKeptWhenTheDegreeGrows_SavedAndLoadBack()
         N = 0 : A = Nothing
         Menu.MenuFile1.PerformClick()
         Dim d = Open(Of PowerEqDat1)()
@@ -43,7 +43,7 @@ Public Class PowerEquaTests
         Assert.That(Title, [Is].EqualTo("cubic"))
     End Sub
 
-    <Test> Sub Job7_FindsEachRootInTheRange_SaysWhenThereIsNone()
+    <Test> Sub Calc_FindsEachRootInTheRange_SaysWhenThereIsNone()
         Dim f = Path.Combine(Dir, "cubic.dat"), rep = Path.Combine(Dir, "cubic.rep")
         File.WriteAllText(f, "プログラム名,PowerEqua" & vbLf & "t" & vbLf & "方程式の次数,3" & vbLf & "h" & vbLf & "h" & vbLf &
                           "a0,-6" & vbLf & "a1,11" & vbLf & "a2,-6" & vbLf & "a3,1" & vbLf)
